@@ -33,7 +33,6 @@ Partial Class DotForm
         Me.ClientSize = New System.Drawing.Size(18, 24)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "FormDot1"
-        Me.ShowIcon = False
         Me.ShowInTaskbar = False
         Me.Text = "FormDot1"
         Me.TopMost = True
