@@ -1,0 +1,68 @@
+Public Class MainFormTests
+
+    <Fact>
+    Public Sub BigViewMenuItemShowsAndHidesTheBigView()
+        Ui.Run(Sub()
+                   Dim main As MainForm = Ui.Main()
+                   main.BigViewMenuItem.Checked = True
+                   main.BigViewMenuItem.PerformClick()
+                   Assert.False(AppState.Navigator.Visible)
+                   Assert.False(AppState.Navigator.RefreshTimer.Enabled)
+                   main.BigViewMenuItem.PerformClick()
+                   Assert.True(AppState.Navigator.Visible)
+                   Assert.Equal(FormWindowState.Normal, AppState.Navigator.WindowState)
+                   Assert.True(AppState.Navigator.RefreshTimer.Enabled)
+                   Assert.Equal(1.0, AppState.Navigator.Opacity, 2)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AdjustFormSizeHFitsTheBigViewToTheImage()
+        Ui.Run(Sub()
+                   Dim main As MainForm = Ui.Main()
+                   main.AdjustFormSizeH.Checked = False
+                   Ui.Drop(Ui.Png(Ui.NewFolder(), "a.png", 200, 150))
+                   AppState.Navigator.ClientSize = New Size(300, 300)
+                   main.AdjustFormSizeH.PerformClick()
+                   Assert.Equal(New Size(200, 150), AppState.Navigator.ClientSize)
+                   main.AdjustFormSizeH.Checked = False
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ScreenListKeepsTheBigViewOnTheChosenScreen()
+        Ui.Run(Sub()
+                   Dim main As MainForm = Ui.Main()
+                   Dim area As Rectangle = Screen.AllScreens(0).WorkingArea
+                   AppState.PageIndex = 0
+                   main.ScreenList.SelectedIndex = 0
+                   Ui.Handle(main, "ScreenList_SelectedIndexChanged")
+                   Assert.Equal(0, AppState.StartIndex)
+                   Assert.Equal({area.X, area.Width, area.Y, area.Height}, {AppState.LastIndex, AppState.PageIndex, AppState.MaxItems, AppState.ItemTotal})
+                   main.BigViewMenuItem.Checked = True
+                   AppState.Navigator.Location = New Point(area.Right + 500, area.Bottom + 500)
+                   Assert.Equal(New Point(area.Right - AppState.Navigator.Width, area.Bottom - AppState.Navigator.Height), AppState.Navigator.Location)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SaveItemWritesTheListToTheChosenFile()
+        Ui.Run(Sub()
+                   Ui.ClearList()
+                   Dim folder As String = Ui.NewFolder()
+                   Ui.Png(folder, "a.png", 4, 3)
+                   Ui.Png(folder, "b.png", 4, 3)
+                   Ui.Drop(folder)
+                   Dim listFile As String = Path.Combine(folder, "saved.dat")
+                   Ui.WhenShown(Of Form)(Sub(dialog)
+                                             Dim fileName As Control = dialog.Controls.OfType(Of ComboBox)().First(Function(c) c.Text = AppState.ItemListFile)
+                                             fileName.Text = listFile
+                                             CType(dialog.AcceptButton, Button).PerformClick()
+                                         End Sub)
+                   Ui.Main().SaveListItem.PerformClick()
+                   Dim lines As String() = File.ReadAllLines(listFile, Text.Encoding.Unicode)
+                   Assert.Equal(Ui.Entries().Concat({"END"}), lines.Skip(4))
+               End Sub)
+    End Sub
+
+End Class

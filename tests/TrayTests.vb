@@ -1,0 +1,82 @@
+Public Class TrayTests
+
+    <Fact>
+    Public Sub DroppedGifJoinsTheListAndIsOpened()
+        Ui.Run(Sub()
+                   Ui.ClearList()
+                   Dim gif As String = Ui.CopyData("anim.gif", Ui.NewFolder())
+                   Ui.Drop(gif)
+                   Dim main As MainForm = Ui.Main()
+                   Assert.Equal({gif}, Ui.Entries())
+                   Assert.Equal(gif, main.tr__42)
+                   Assert.Equal(3, main.コマ数)
+                   Assert.Equal(1.5, main.GifAnimeTime, 3)
+                   Dim view As BigViewForm = AppState.Navigator
+                   Assert.Equal({8, 6}, {view._originalWidth, view._originalHeight})
+                   Assert.Equal("anim.gif", view._infoText)
+                   Assert.Equal(132, view._fileSize)
+                   Assert.Equal("132B", view._fileSizeText)
+                   Assert.Equal(Path.GetDirectoryName(gif), view._folderName)
+                   Assert.Equal(File.GetLastWriteTime(gif).ToString("yyyy/MM/dd HH:mm:ss"), view._modifiedTime)
+                   Assert.Equal(New Size(8, 6), AppState.PlaceholderImage.Size)
+                   Assert.Equal(Color.Red.ToArgb(), AppState.PlaceholderImage.GetPixel(0, 0).ToArgb())
+                   Assert.Same(AppState.PlaceholderImage, main.PictureBox1.Image)
+                   Assert.True(view.Visible)
+                   Assert.Equal(New Size(8, 6), AppState.MainWindow.ImageBox.Image.Size)
+                   Assert.Same(main.tr__502CMS, main.PictureBox1.ContextMenuStrip)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DroppedFolderGivesItsImagesSortedAndOpensTheFirst()
+        Ui.Run(Sub()
+                   Ui.ClearList()
+                   Dim folder As String = Ui.NewFolder()
+                   Dim b As String = Ui.Png(folder, "b.png", 4, 3)
+                   Dim a As String = Ui.Png(folder, "a.png", 4, 3)
+                   File.WriteAllText(Path.Combine(folder, "note.doc"), "x")
+                   Ui.Drop(folder)
+                   Assert.Equal({a, b}, Ui.Entries())
+                   Assert.Equal(a, Ui.Main().tr__42)
+                   Ui.Drop(a)
+                   Assert.Equal({a, b}, Ui.Entries())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OtherFilesAreNotLoaded()
+        Ui.Run(Sub()
+                   Ui.ClearList()
+                   Dim other As String = Path.Combine(Ui.NewFolder(), "note.doc")
+                   File.WriteAllText(other, "x")
+                   Ui.Drop(other)
+                   Assert.Equal(0, ImageStore.iListFilesVolume)
+                   Assert.NotEqual(other, Ui.Main().tr__42)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DraggingKeepsTheTrayInsideTheWorkingArea()
+        Ui.Run(Sub()
+                   Dim tray As TrayForm = AppState.MainWindow
+                   Ui.Handle(tray, "ImageBox_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
+                   Ui.Handle(tray, "ImageBox_MouseMove", New MouseEventArgs(MouseButtons.Left, 0, 30, 25, 0))
+                   Assert.Equal(New Point(tray._formLeft, tray._formTop), tray.Location)
+                   Ui.Handle(tray, "ImageBox_MouseMove", New MouseEventArgs(MouseButtons.Left, 0, -5000, 10, 0))
+                   Assert.Equal(0, tray.Left)
+                   Ui.Handle(tray, "ImageBox_MouseMove", New MouseEventArgs(MouseButtons.Left, 0, 5000, 10, 0))
+                   Assert.Equal(tray._screenWidth - tray.Width, tray.Left)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CloseButtonClosesTheTray()
+        Ui.Run(Sub()
+                   AppState.MainWindow.CloseButton.PerformClick()
+                   Assert.False(AppState.ShowTray)
+                   Assert.True(AppState.MainWindow.IsDisposed)
+                   Ui.ReopenTray()
+               End Sub)
+    End Sub
+
+End Class
