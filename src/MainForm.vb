@@ -88,13 +88,18 @@ Public Class MainForm
 
     Private Sub BigViewMenuItem_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BigViewMenuItem.CheckedChanged
         If BigViewMenuItem.Checked Then
-            AppState.Navigator.Show()
-            AppState.Navigator.WindowState = FormWindowState.Normal
-            AppState.Navigator.RefreshTimer.Enabled = True
-            AppState.Navigator.FadeIn()
-        Else
+            ShowBigView()
+        ElseIf AppState.Navigator.Visible Then
+            ' The view's FormClosing hides it before it clears this check, so it is not closed twice.
             AppState.Navigator.Close()
         End If
+    End Sub
+
+    Private Sub ShowBigView()
+        AppState.Navigator.Show()
+        AppState.Navigator.WindowState = FormWindowState.Normal
+        AppState.Navigator.RefreshTimer.Enabled = True
+        AppState.Navigator.FadeIn()
     End Sub
 
     Private Sub AdjustFormSizeH_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AdjustFormSizeH.CheckedChanged
@@ -173,7 +178,8 @@ Public Class MainForm
         AppState.Navigator._folderName = info.DirectoryName
         ShowFrame()
 
-        BigViewMenuItem.Checked = True
+        ' Alt+Delete hides the view and leaves the check set, so a checked item shows it again.
+        If BigViewMenuItem.Checked Then ShowBigView() Else BigViewMenuItem.Checked = True
         If AdjustFormSizeH.Checked Then AppState.Navigator.FitWindowToImage()
     End Sub
 
