@@ -26,6 +26,7 @@ Public Class ImageListTests
                    Dim a As String = Ui.Png(folder, "a.png", 4, 3)
                    Dim list As String = ListFile(Path.Combine(folder, "list.dat"), c, Path.Combine(folder, "gone.png"), a, c)
                    Ui.Main().PictureBox1.ContextMenuStrip = Nothing
+                   AppState.ItemList._cancelRequested = True
                    Ui.Drop(list)
                    Assert.True(AppState.MainWindow.IsDisposed)
                    Ui.WaitFor(Function() ImageStore.iListFilesVolume > 0)
@@ -70,6 +71,19 @@ Public Class ImageListTests
                    AppState.ItemList._listFilePath = oneEntry
                    AppState.ItemList.SaveList()
                    Assert.False(File.Exists(oneEntry))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ForceQuitStopsTheLoad()
+        Ui.Run(Sub()
+                   Ui.ClearList()
+                   Dim folder As String = Ui.NewFolder()
+                   Dim form As New ImageListForm()
+                   form._listFilePath = ListFile(Path.Combine(folder, "list.dat"), Ui.Png(folder, "a.png", 4, 3), Ui.Png(folder, "b.png", 4, 3))
+                   Ui.Handle(form, "ForceQuitButton_Click")
+                   form.LoadList()
+                   Assert.Empty(Ui.Entries())
                End Sub)
     End Sub
 
