@@ -44,6 +44,19 @@ Public Class TrayTests
     End Sub
 
     <Fact>
+    Public Sub FileThatCannotBeReadIsRefused()
+        Ui.Run(Sub()
+                   Ui.ClearList()
+                   Dim folder As String = Ui.NewFolder()
+                   Dim a As String = Ui.Png(folder, "a.png", 4, 3)
+                   Using New FileStream(Ui.Png(folder, "b.png", 4, 3), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+                       Ui.Drop(folder)
+                   End Using
+                   Assert.Equal({a}, Ui.Entries())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub OtherFilesAreNotLoaded()
         Ui.Run(Sub()
                    Ui.ClearList()
