@@ -149,9 +149,10 @@ Public Class MainForm
         コマ数 = img.GetFrameCount(_frameDimension)
         GifAnimeTime = 0
         ReDim _delays(コマ数 - 1)
+        Dim hasDelays As Boolean = コマ数 > 1 AndAlso img.PropertyIdList.Contains(&H5100)
         For i As Integer = 0 To コマ数 - 1
             Dim delay As Integer = 0
-            If コマ数 > 1 And img.PropertyIdList.Contains(&H5100) Then
+            If hasDelays Then
                 ' libgdiplus gives only the selected frame's delay (4 bytes); Windows gives all.
                 img.SelectActiveFrame(_frameDimension, i)
                 Dim value As Byte() = img.GetPropertyItem(&H5100).Value
@@ -160,7 +161,7 @@ Public Class MainForm
             GifAnimeTime += delay / 1000
             _delays(i) = Math.Max(delay, 10)
         Next
-        If コマ数 > 1 Then img.SelectActiveFrame(_frameDimension, 0)
+        If hasDelays Then img.SelectActiveFrame(_frameDimension, 0)
         _image = img
         _frame = 0
         _frameTime = 0
