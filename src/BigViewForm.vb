@@ -72,8 +72,8 @@ Public Class BigViewForm
     End Sub
 
     ''' <summary>
-    ''' Only Alt+Delete or Ctrl+Delete reach the end of this handler. It hides the view, then asks
-    ''' whether to close the main form.
+    ''' Only Alt+Delete or Ctrl+Delete reach the end of this handler. It hides the view and stops it
+    ''' as closing does, then asks whether to close the main form.
     ''' </summary>
     Private Sub BigViewForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown, ImageView.KeyDown
         Dim keyCode As Integer = CInt(e.KeyCode)
@@ -86,7 +86,7 @@ Public Class BigViewForm
         Else
             Return
         End If
-        Me.Hide()
+        Me.Close()
         If MsgBox("終了しますか", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
             My.Forms.MainForm.Close()
         End If
@@ -590,8 +590,11 @@ Public Class BigViewForm
             e.Graphics.DrawString(message, textFont, brush, (x1 + 2), (y1 - 0))
             e.Graphics.DrawString(message, textFont, brush, (x1 - 0), (y1 - 2))
             e.Graphics.DrawString(message, textFont, brush, (x1 - 0), (y1 + 2))
+            brush.Dispose()
             brush = New SolidBrush(Color.Black)
             e.Graphics.DrawString(message, textFont, brush, (x1 - 0), (y1 - 0))
+            brush.Dispose()
+            textFont.Dispose()
             If _infoLevel <= 4 Then Exit Sub
         Catch ex As Exception
         End Try
@@ -742,7 +745,9 @@ Public Class BigViewForm
         Call My.Forms.MainForm.ImageAnimetion()
         If My.Forms.MainForm.ImageChanged = True Then
             If AppState.StepSize = 1 Then
+                Dim oldImage As Image = ImageView.Image
                 ImageView.Image = CType(AppState.PlaceholderImage.Clone(), Image)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
             Else
                 ImageView.Refresh()
             End If
@@ -972,7 +977,9 @@ Public Class BigViewForm
 
         ' Clears the PictureBox image. In Normal mode the next timer tick puts the current frame
         ' back.
+        Dim oldImage As Image = ImageView.Image
         ImageView.Image = CType(_blankImage.Clone(), Image)
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         ' AppState.StepSize must be a valid index into QualityNames.
         _qualityText = "画像品質 : " & AppState.QualityNames(AppState.StepSize) '今現在の表示している画像品質
     End Sub

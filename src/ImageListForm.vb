@@ -198,7 +198,7 @@ Public Class ImageListForm
         ImageStore.iListFilesVolume = index    'ファイル数保存
     End Sub
     Public Sub AppendList()
-        Dim iwork As Integer
+        Dim iwork As Integer = ImageStore.iListFilesVolume
         Dim bHeaderRead As Boolean = False
         ' FDCLEAR fills sDriveStringDESKTOP and SearchFolders for OnedriveSwap2. LoadList does not
         ' call it, so a direct LoadList uses whatever an earlier AppendList left.

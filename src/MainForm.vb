@@ -179,7 +179,7 @@ Public Class MainForm
         AppState.Navigator._folderName = info.DirectoryName
         ShowFrame()
 
-        ' Alt+Delete hides the view and leaves the check set, so a checked item shows it again.
+        ' With the item checked already, the view is restored and its timer restarted.
         If BigViewMenuItem.Checked Then ShowBigView() Else BigViewMenuItem.Checked = True
         If AdjustFormSizeH.Checked Then AppState.Navigator.FitWindowToImage()
     End Sub

@@ -62,8 +62,12 @@ Public Class TrayForm
                 CloseButton.Font = tmpFont
                 Bw = i
                 i = 0
+            Else
+                tmpFont.Dispose()
             End If
         Next i
+        g.Dispose()
+        bm.Dispose()
 
         ImageBox.Refresh()
 
@@ -192,7 +196,10 @@ Public Class TrayForm
 
         ' Clears the old preview first, so it is cleared even when the drop is rejected below.
         Dim bmp As New Bitmap(16, 16)
+        Dim oldImage As Image = ImageBox.Image
         ImageBox.Image = bmp.Clone
+        bmp.Dispose()
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim DropFPs() As String
         DropFPs = e.Data.GetData(DataFormats.FileDrop)
         If DropFPs Is Nothing OrElse DropFPs.Length = 0 Then Exit Sub
@@ -301,8 +308,11 @@ Public Class TrayForm
         Dim g As Graphics = Graphics.FromImage(dst)
 
         g.DrawImage(bmp, 0, 0, bmp.Width, bmp.Height)
+        g.Dispose()
         bmp.Dispose()
+        Dim oldImage As Image = ImageBox.Image
         ImageBox.Image = dst
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
@@ -325,6 +335,8 @@ Public Class TrayForm
         pn = New Pen(Color.White)
         e.Graphics.DrawRectangle(pn, 0, 0, w, h)
         e.Graphics.DrawRectangle(pa, 1, 1, w - 2, h - 2)
+        pn.Dispose()
+        pa.Dispose()
         If Me.Enabled = False Then
             Dim g As Graphics = e.Graphics
             Dim str As String = _placeholderText
@@ -349,6 +361,7 @@ Public Class TrayForm
             g.DrawString(str, fnt, Brushes.White, cntW - 0, cntH + 1)
 
             g.DrawString(str, fnt, Brushes.Black, cntW, cntH)
+            fnt.Dispose()
         End If
 
     End Sub

@@ -11,10 +11,12 @@ Public Class BigViewTests
     End Property
 
     ''' <summary>
-    ''' Opens the three-frame GIF (red 0.3 s, lime 0.5 s, blue 0.7 s) at normal quality.
+    ''' Opens the three-frame GIF (red 0.3 s, lime 0.5 s, blue 0.7 s) at normal quality, in a view
+    ''' already faded in, so that the fade does not eat into the first frame.
     ''' </summary>
     Private Sub OpenGif()
         AppState.StepSize = 1
+        Ui.Main().BigViewMenuItem.Checked = True
         Ui.Drop(Ui.CopyData("anim.gif", Ui.NewFolder()))
     End Sub
 
@@ -36,7 +38,10 @@ Public Class BigViewTests
         Ui.Run(Sub()
                    OpenGif()
                    Assert.Equal(Color.Red.ToArgb(), TickAfter(150).ToArgb())
+                   Dim shown As Image = View.ImageView.Image
                    Assert.Equal(Color.Lime.ToArgb(), TickAfter(200).ToArgb())
+                   ' The frame replaced is released.
+                   Assert.Throws(Of ArgumentException)(Function() shown.Width)
                    Assert.Equal(Color.Blue.ToArgb(), TickAfter(500).ToArgb())
                    Assert.Equal(Color.Red.ToArgb(), TickAfter(700).ToArgb())
                End Sub)

@@ -48,6 +48,8 @@ Public Class ImageListTests
                    Dim b As String = Ui.Png(folder, "b.png", 4, 3)
                    Dim c As String = Ui.Png(folder, "c.png", 4, 3)
                    Assert.Equal({a, b, c, d}, Load(ListFile(Path.Combine(folder, "list.txt"), c, d, b)))
+                   ' A count of one adds nothing and keeps the old entries.
+                   Assert.Equal({a, b, c, d}, Load(ListFile(Path.Combine(folder, "one.txt"), Ui.Png(folder, "e.png", 4, 3))))
                End Sub)
     End Sub
 
