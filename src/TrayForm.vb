@@ -197,8 +197,7 @@ Public Class TrayForm
         ' Clears the old preview first, so it is cleared even when the drop is rejected below.
         Dim bmp As New Bitmap(16, 16)
         Dim oldImage As Image = ImageBox.Image
-        ImageBox.Image = bmp.Clone
-        bmp.Dispose()
+        ImageBox.Image = bmp
         If oldImage IsNot Nothing Then oldImage.Dispose()
         Dim DropFPs() As String
         DropFPs = e.Data.GetData(DataFormats.FileDrop)
