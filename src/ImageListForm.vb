@@ -101,10 +101,11 @@ Public Class ImageListForm
                                     '該当ファイルがない場合は、取得したパスで置換
                                     Static s4 As String = ""
                                     ' s4 is Static, so it keeps its value across calls on this
-                                    ' form. ImageStore.rm is asked only while s4 is empty, and the
-                                    ' prefix is then replaced by s4 instead of the drive letter.
+                                    ' form. ImageStore.AskDrive is asked only while s4 is empty,
+                                    ' and the prefix is then replaced by s4 instead of the drive
+                                    ' letter.
                                     If s4 = "" Then
-                                        ImageStore.rm(s4)
+                                        ImageStore.AskDrive(s4)
                                     End If
                                     sReadDelimitation = s4 & Mid(sReadDelimitationBase, 4, Len(sReadDelimitationBase) - 3)
                                 End If
@@ -113,14 +114,14 @@ Public Class ImageListForm
                         Do
                             If System.IO.File.Exists(sReadDelimitation) = True Then
                                 '重複チェック,オーバフロー対策
-                                If ImageStore.qb(sReadDelimitation) = True Then   'アクセス権なしチェック
+                                If ImageStore.IsReadable(sReadDelimitation) = True Then   'アクセス権なしチェック
                                     '一覧に追加
                                     index = index + 1     'カウントアップ
-                                    ' index is counted up before ri. If ri refuses the entry the
-                                    ' count is rolled back, and the slot is reused by the next
-                                    ' line or cut off by the final ReDim Preserve.
+                                    ' index is counted up before StoreEntry. If StoreEntry refuses
+                                    ' the entry the count is rolled back, and the slot is reused by
+                                    ' the next line or cut off by the final ReDim Preserve.
                                     ImageStore.rListFiles(index).sAddress = sReadDelimitation
-                                    If ImageStore.ri(index, sReadDelimitation, "ソートなし") = False Then '格納
+                                    If ImageStore.StoreEntry(index, sReadDelimitation, "ソートなし") = False Then '格納
                                         index = index - 1     '重複確認により登録しなかった場合巻き戻し
                                     Else
                                         'ファイル見つかったらラベル表示
@@ -250,7 +251,7 @@ Public Class ImageListForm
                                     '該当ファイルがない場合は、取得したパスで置換
                                     Static sr2 As String = ""
                                     If sr2 = "" Then
-                                        ImageStore.rm(sr2)
+                                        ImageStore.AskDrive(sr2)
                                     End If
                                     sReadDelimitation = sr2 & Mid(sReadDelimitationBase, 4, Len(sReadDelimitationBase) - 3)
                                 End If
@@ -259,11 +260,11 @@ Public Class ImageListForm
                         Do
                             If System.IO.File.Exists(sReadDelimitation) = True Then
                                 '重複チェック,オーバフロー対策
-                                If ImageStore.qb(sReadDelimitation) = True Then   'アクセス権なしチェック
+                                If ImageStore.IsReadable(sReadDelimitation) = True Then   'アクセス権なしチェック
                                     '一覧に追加
                                     index = index + 1     'カウントアップ
                                     ImageStore.rListFiles(index + iwork).sAddress = sReadDelimitation
-                                    If ImageStore.ri(index + iwork, sReadDelimitation, "ソート") = False Then '格納
+                                    If ImageStore.StoreEntry(index + iwork, sReadDelimitation, "ソート") = False Then '格納
                                         index = index - 1     '重複確認により登録しなかった場合巻き戻し
                                     Else
                                         'ファイル見つかったらラベル表示
@@ -555,12 +556,12 @@ Public Class ImageListForm
     End Sub
 
     Private Sub QuitApplication()
-        ImageStore.amw.Interval = 10
-        ImageStore.amw.Enabled = True
+        ImageStore.QuitTimer.Interval = 10
+        ImageStore.QuitTimer.Enabled = True
         Try
             ' Disposal errors are ignored so Close and End still run; End then stops the program
             ' at once.
-            ImageStore.aoj.Dispose()
+            ImageStore.QuitResource.Dispose()
         Catch ex As System.Exception
         End Try
         Close()

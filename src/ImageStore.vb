@@ -15,14 +15,8 @@ Module ImageStore
 
     Public rListFiles(0) As ListFile
     Public iListFilesVolume As Integer = 0
-    Public amw As New Timer
-    Public aoj As IDisposable
-
-    Public ReadOnly Property tr__9Dn As Integer
-        Get
-            Return iListFilesVolume
-        End Get
-    End Property
+    Public QuitTimer As New Timer
+    Public QuitResource As IDisposable
 
     Public ReadOnly Property CloseButtonImage As Bitmap
         Get
@@ -33,7 +27,7 @@ Module ImageStore
     ''' <summary>
     ''' True when the file can be opened for reading.
     ''' </summary>
-    Public Function qb(ByVal path As String) As Boolean
+    Public Function IsReadable(ByVal path As String) As Boolean
         Try
             IO.File.OpenRead(path).Close()
             Return True
@@ -47,7 +41,7 @@ Module ImageStore
     ''' hold it already. With ソート, slots 1 to index stay in path order; ソートなし keeps the order
     ''' as read.
     ''' </summary>
-    Public Function ri(ByVal index As Integer, ByVal path As String, ByVal mode As String) As Boolean
+    Public Function StoreEntry(ByVal index As Integer, ByVal path As String, ByVal mode As String) As Boolean
         For i As Integer = 1 To index - 1
             If rListFiles(i).sAddress = path Then Return False
         Next
@@ -68,7 +62,7 @@ Module ImageStore
     ''' s becomes its first character, the part LoadList takes from the list's own path; on cancel
     ''' s stays as it was.
     ''' </summary>
-    Public Sub rm(ByRef s As String)
+    Public Sub AskDrive(ByRef s As String)
         Using chooser As New DriveSelectionForm()
             chooser.DriveList.Items.Clear()
             For Each drive As IO.DriveInfo In IO.DriveInfo.GetDrives()

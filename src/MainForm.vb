@@ -131,7 +131,7 @@ Public Class MainForm
     Private Function AddToList(ByVal path As String) As Boolean
         Dim index As Integer = ImageStore.iListFilesVolume + 1
         ReDim Preserve ImageStore.rListFiles(index)
-        If ImageStore.qb(path) AndAlso ImageStore.ri(index, path, "ソート") Then
+        If ImageStore.IsReadable(path) AndAlso ImageStore.StoreEntry(index, path, "ソート") Then
             ImageStore.iListFilesVolume = index
             Return True
         End If

@@ -291,7 +291,7 @@ Public Class TrayForm
             ShowImage(CurrentPath)
         End If
 
-        If ImageStore.tr__9Dn >= 1 Then
+        If ImageStore.iListFilesVolume >= 1 Then
             My.Forms.MainForm.PictureBox1.ContextMenuStrip = My.Forms.MainForm.tr__502CMS
         End If
 
