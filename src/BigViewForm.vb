@@ -988,7 +988,7 @@ Public Class BigViewForm
     End Sub
 
     Private Sub RestoreMainWindow()
-        My.Forms.MainForm.FormsMaximize()
+        My.Forms.MainForm.RestoreWindow()
     End Sub
 
     Private Sub PauseButton_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PauseButton.MouseMove

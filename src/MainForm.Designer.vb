@@ -28,12 +28,12 @@ Partial Class MainForm
         Me.MainContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.BigViewMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.AdjustFormSizeH = New System.Windows.Forms.ToolStripMenuItem
-        Me.tr__502CMS = New System.Windows.Forms.ContextMenuStrip(Me.components)
+        Me.ListContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
         Me.SaveListItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ListTimer = New System.Windows.Forms.Timer(Me.components)
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.MainContextMenu.SuspendLayout()
-        Me.tr__502CMS.SuspendLayout()
+        Me.ListContextMenu.SuspendLayout()
         Me.SuspendLayout()
         '
         'ScreenList
@@ -68,10 +68,10 @@ Partial Class MainForm
         Me.AdjustFormSizeH.Name = "AdjustFormSizeH"
         Me.AdjustFormSizeH.Text = "元型サイズに合わせる"
         '
-        'tr__502CMS
+        'ListContextMenu
         '
-        Me.tr__502CMS.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SaveListItem})
-        Me.tr__502CMS.Name = "tr__502CMS"
+        Me.ListContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SaveListItem})
+        Me.ListContextMenu.Name = "ListContextMenu"
         '
         'SaveListItem
         '
@@ -94,7 +94,7 @@ Partial Class MainForm
         Me.Text = "メイン"
         CType(Me.PictureBox1, System.ComponentModel.ISupportInitialize).EndInit()
         Me.MainContextMenu.ResumeLayout(False)
-        Me.tr__502CMS.ResumeLayout(False)
+        Me.ListContextMenu.ResumeLayout(False)
         Me.ResumeLayout(False)
 
     End Sub
@@ -103,7 +103,7 @@ Partial Class MainForm
     Friend WithEvents MainContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents BigViewMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents AdjustFormSizeH As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents tr__502CMS As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ListContextMenu As System.Windows.Forms.ContextMenuStrip
     Friend WithEvents SaveListItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ListTimer As System.Windows.Forms.Timer
 End Class

@@ -23,14 +23,15 @@ Public Class MainForm
         InterpolationMode.HighQualityBilinear, InterpolationMode.HighQualityBicubic}
 
     ''' <summary>
-    ''' A dropped list file waits in tr__Delay3 while tr__Timer03 is set, until ListTimer loads it.
+    ''' A dropped list file waits in PendingListFile while ListPending is set, until ListTimer loads
+    ''' it.
     ''' </summary>
-    Public tr__Delay3 As String = ""
-    Public tr__Timer03 As Boolean = False
+    Public PendingListFile As String = ""
+    Public ListPending As Boolean = False
     ''' <summary>
     ''' Path of the opened image; "" while none is open.
     ''' </summary>
-    Public tr__42 As String = ""
+    Public ImagePath As String = ""
     Public MonSizeF As Boolean = False
     Public ThreadsStop As Boolean = False
     Public ImageChanged As Boolean = False
@@ -65,7 +66,7 @@ Public Class MainForm
         AppState.ShowTray = False
     End Sub
 
-    Public Sub FormsMaximize()
+    Public Sub RestoreWindow()
         Me.WindowState = FormWindowState.Normal
     End Sub
 
@@ -103,7 +104,7 @@ Public Class MainForm
     End Sub
 
     Private Sub AdjustFormSizeH_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AdjustFormSizeH.CheckedChanged
-        If AdjustFormSizeH.Checked And tr__42 <> "" Then AppState.Navigator.FitWindowToImage()
+        If AdjustFormSizeH.Checked And ImagePath <> "" Then AppState.Navigator.FitWindowToImage()
     End Sub
 
     ''' <summary>
@@ -166,7 +167,7 @@ Public Class MainForm
         _frame = 0
         _frameTime = 0
         _lastTick = Now
-        tr__42 = path
+        ImagePath = path
 
         Dim info As New IO.FileInfo(path)
         AppState.Navigator._originalWidth = img.Width
@@ -229,21 +230,21 @@ Public Class MainForm
     ''' <summary>
     ''' Starts the one-shot ListTimer, so that the tray's drop returns before the list loads.
     ''' </summary>
-    Public Sub timer3Nx()
+    Public Sub StartListTimer()
         ListTimer.Start()
     End Sub
 
     Private Sub ListTimer_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListTimer.Tick
         ListTimer.Stop()
-        If tr__Timer03 = False Then Return
-        tr__Timer03 = False
-        AppState.ItemList._listFilePath = tr__Delay3
+        If ListPending = False Then Return
+        ListPending = False
+        AppState.ItemList._listFilePath = PendingListFile
         AppState.ItemList._cancelRequested = False
         AppState.ItemList.Show()
         AppState.ItemList.AppendList()
         AppState.ItemList.Hide()
         If ImageStore.iListFilesVolume >= 1 Then
-            PictureBox1.ContextMenuStrip = tr__502CMS
+            PictureBox1.ContextMenuStrip = ListContextMenu
             OpenImage(ImageStore.rListFiles(1).sAddress)
         End If
     End Sub

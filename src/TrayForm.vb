@@ -246,9 +246,9 @@ Public Class TrayForm
                 ' Hands the path to the main form's timer and closes this window; Exit Sub keeps
                 ' the rest from running on the closed form.
                 Me.Hide()
-                My.Forms.MainForm.tr__Delay3 = CurrentPath
-                My.Forms.MainForm.tr__Timer03 = True
-                My.Forms.MainForm.timer3Nx()
+                My.Forms.MainForm.PendingListFile = CurrentPath
+                My.Forms.MainForm.ListPending = True
+                My.Forms.MainForm.StartListTimer()
                 Close()
                 Exit Sub
             Case Else
@@ -283,8 +283,8 @@ Public Class TrayForm
             My.Computer.Audio.PlaySystemSound(SystemSounds.Beep)
             Exit Sub
         End If
-        ' An empty tr__42 ends here, so no preview or context menu is set.
-        If My.Forms.MainForm.tr__42 = "" Then
+        ' An empty ImagePath ends here, so no preview or context menu is set.
+        If My.Forms.MainForm.ImagePath = "" Then
             Exit Sub
         End If
         If IsImageFile = True Then
@@ -292,7 +292,7 @@ Public Class TrayForm
         End If
 
         If ImageStore.iListFilesVolume >= 1 Then
-            My.Forms.MainForm.PictureBox1.ContextMenuStrip = My.Forms.MainForm.tr__502CMS
+            My.Forms.MainForm.PictureBox1.ContextMenuStrip = My.Forms.MainForm.ListContextMenu
         End If
 
     End Sub

@@ -31,8 +31,8 @@ Public Class ImageListTests
                    Assert.True(AppState.MainWindow.IsDisposed)
                    Ui.WaitFor(Function() ImageStore.iListFilesVolume > 0)
                    Assert.Equal({c, a}, Ui.Entries())
-                   Assert.Equal(c, Ui.Main().tr__42)
-                   Assert.Same(Ui.Main().tr__502CMS, Ui.Main().PictureBox1.ContextMenuStrip)
+                   Assert.Equal(c, Ui.Main().ImagePath)
+                   Assert.Same(Ui.Main().ListContextMenu, Ui.Main().PictureBox1.ContextMenuStrip)
                    Ui.ReopenTray()
                End Sub)
     End Sub

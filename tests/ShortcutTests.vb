@@ -26,14 +26,14 @@ Public Class ShortcutTests
                    Ui.ClearList()
                    Dim gif As String = Ui.CopyData("anim.gif", Ui.NewFolder())
                    Ui.Drop(Shortcut(gif))
-                   Assert.Equal(gif, Ui.Main().tr__42)
+                   Assert.Equal(gif, Ui.Main().ImagePath)
                    Assert.Equal({gif}, Ui.Entries())
 
                    Dim folder As String = Ui.NewFolder()
                    Dim png As String = Ui.Png(folder, "a.png", 4, 3)
                    Ui.Drop(Shortcut(folder))
                    Assert.Equal({gif, png}.OrderBy(Function(p) p, StringComparer.Ordinal), Ui.Entries())
-                   Assert.Equal(png, Ui.Main().tr__42)
+                   Assert.Equal(png, Ui.Main().ImagePath)
                End Sub)
     End Sub
 

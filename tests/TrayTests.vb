@@ -8,7 +8,7 @@ Public Class TrayTests
                    Ui.Drop(gif)
                    Dim main As MainForm = Ui.Main()
                    Assert.Equal({gif}, Ui.Entries())
-                   Assert.Equal(gif, main.tr__42)
+                   Assert.Equal(gif, main.ImagePath)
                    Assert.Equal(3, main.コマ数)
                    Assert.Equal(1.5, main.GifAnimeTime, 3)
                    Dim view As BigViewForm = AppState.Navigator
@@ -23,7 +23,7 @@ Public Class TrayTests
                    Assert.Same(AppState.PlaceholderImage, main.PictureBox1.Image)
                    Assert.True(view.Visible)
                    Assert.Equal(New Size(8, 6), AppState.MainWindow.ImageBox.Image.Size)
-                   Assert.Same(main.tr__502CMS, main.PictureBox1.ContextMenuStrip)
+                   Assert.Same(main.ListContextMenu, main.PictureBox1.ContextMenuStrip)
                End Sub)
     End Sub
 
@@ -37,7 +37,7 @@ Public Class TrayTests
                    File.WriteAllText(Path.Combine(folder, "note.doc"), "x")
                    Ui.Drop(folder)
                    Assert.Equal({a, b}, Ui.Entries())
-                   Assert.Equal(a, Ui.Main().tr__42)
+                   Assert.Equal(a, Ui.Main().ImagePath)
                    Ui.Drop(a)
                    Assert.Equal({a, b}, Ui.Entries())
                End Sub)
@@ -64,7 +64,7 @@ Public Class TrayTests
                    File.WriteAllText(other, "x")
                    Ui.Drop(other)
                    Assert.Equal(0, ImageStore.iListFilesVolume)
-                   Assert.NotEqual(other, Ui.Main().tr__42)
+                   Assert.NotEqual(other, Ui.Main().ImagePath)
                End Sub)
     End Sub
 
