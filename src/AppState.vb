@@ -7,10 +7,10 @@ Module AppState
     ''' <summary>
     ''' Created once, when AppState is first used, not each time a form is shown.
     ''' </summary>
-    Public MainWindow As TrayForm = New TrayForm()
-    Public ItemList As ImageListForm = New ImageListForm()
-    Public Navigator As BigViewForm = New BigViewForm()
-    Public Renderer As DotForm = New DotForm()
+    Public Tray As TrayForm = New TrayForm()
+    Public ListForm As ImageListForm = New ImageListForm()
+    Public BigView As BigViewForm = New BigViewForm()
+    Public Dot As DotForm = New DotForm()
 
     Public ShowTray As Boolean = True
 

@@ -109,7 +109,7 @@ Public Class BigViewForm
         _borderWidth = Me.Width - Me.ClientSize.Width 'フォームの横幅　枠の長さ取得
         _borderHeight = Me.Height - Me.ClientSize.Height 'フォームの縦　幅の長さ取得
         _infoLevel = 0
-        Dim navigatorOffset As Integer = AppState.Navigator.Left + AppState.Navigator.Top
+        Dim navigatorOffset As Integer = AppState.BigView.Left + AppState.BigView.Top
         ImageView.Width = Me.ClientSize.Width
         ImageView.Height = Me.ClientSize.Height
         ContextMenu.Font = My.Forms.MainForm.MainContextMenu.Font
@@ -121,7 +121,7 @@ Public Class BigViewForm
         _screenHeight = workingArea.Height
         _formLeft = Me.Left
         _formTop = Me.Top
-        AppState.Navigator._isShown = True
+        AppState.BigView._isShown = True
 
         My.Forms.MainForm.SyncMonitorSettings()
 
@@ -820,8 +820,8 @@ Public Class BigViewForm
     End Sub
 
     ''' <summary>
-    ''' In loading mode the Navigator is maximised. Otherwise the main form is restored first and
-    ''' the Navigator returns to normal size.
+    ''' In loading mode the big view is maximised. Otherwise the main form is restored first and
+    ''' the big view returns to normal size.
     ''' </summary>
     Private Sub LargeViewItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LargeViewItem.Click
         My.Forms.MainForm.AdjustFormSizeH.Checked = False
@@ -830,10 +830,10 @@ Public Class BigViewForm
         My.Forms.MainForm.MonSizeF = False
         _infoLevel = 0
         If AppState.IsLoading Then
-            AppState.Navigator.WindowState = Windows.Forms.FormWindowState.Maximized
+            AppState.BigView.WindowState = Windows.Forms.FormWindowState.Maximized
         Else
             RestoreMainWindow()
-            AppState.Navigator.WindowState = Windows.Forms.FormWindowState.Normal
+            AppState.BigView.WindowState = Windows.Forms.FormWindowState.Normal
         End If
 
     End Sub

@@ -58,8 +58,8 @@ Public Class MainForm
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ScreenList.Items.AddRange(Screen.AllScreens)
         ScreenList.SelectedIndex = AppState.StartIndex
-        If AppState.ShowTray Then AppState.MainWindow.Show()
-        AppState.Renderer.Show()
+        If AppState.ShowTray Then AppState.Tray.Show()
+        AppState.Dot.Show()
     End Sub
 
     Public Sub CloseTray()
@@ -90,21 +90,21 @@ Public Class MainForm
     Private Sub BigViewMenuItem_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BigViewMenuItem.CheckedChanged
         If BigViewMenuItem.Checked Then
             ShowBigView()
-        ElseIf AppState.Navigator.Visible Then
+        ElseIf AppState.BigView.Visible Then
             ' The view's FormClosing hides it before it clears this check, so it is not closed twice.
-            AppState.Navigator.Close()
+            AppState.BigView.Close()
         End If
     End Sub
 
     Private Sub ShowBigView()
-        AppState.Navigator.Show()
-        AppState.Navigator.WindowState = FormWindowState.Normal
-        AppState.Navigator.RefreshTimer.Enabled = True
-        AppState.Navigator.FadeIn()
+        AppState.BigView.Show()
+        AppState.BigView.WindowState = FormWindowState.Normal
+        AppState.BigView.RefreshTimer.Enabled = True
+        AppState.BigView.FadeIn()
     End Sub
 
     Private Sub AdjustFormSizeH_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles AdjustFormSizeH.CheckedChanged
-        If AdjustFormSizeH.Checked And ImagePath <> "" Then AppState.Navigator.FitWindowToImage()
+        If AdjustFormSizeH.Checked And ImagePath <> "" Then AppState.BigView.FitWindowToImage()
     End Sub
 
     ''' <summary>
@@ -170,19 +170,19 @@ Public Class MainForm
         ImagePath = path
 
         Dim info As New IO.FileInfo(path)
-        AppState.Navigator._originalWidth = img.Width
-        AppState.Navigator._originalHeight = img.Height
-        AppState.Navigator._infoText = info.Name
-        AppState.Navigator._fileSize = CInt(info.Length)
-        AppState.Navigator._fileSizeText = SizeText(info.Length)
-        AppState.Navigator._createdTime = info.CreationTime.ToString("yyyy/MM/dd HH:mm:ss")
-        AppState.Navigator._modifiedTime = info.LastWriteTime.ToString("yyyy/MM/dd HH:mm:ss")
-        AppState.Navigator._folderName = info.DirectoryName
+        AppState.BigView._originalWidth = img.Width
+        AppState.BigView._originalHeight = img.Height
+        AppState.BigView._infoText = info.Name
+        AppState.BigView._fileSize = CInt(info.Length)
+        AppState.BigView._fileSizeText = SizeText(info.Length)
+        AppState.BigView._createdTime = info.CreationTime.ToString("yyyy/MM/dd HH:mm:ss")
+        AppState.BigView._modifiedTime = info.LastWriteTime.ToString("yyyy/MM/dd HH:mm:ss")
+        AppState.BigView._folderName = info.DirectoryName
         ShowFrame()
 
         ' With the item checked already, the view is restored and its timer restarted.
         If BigViewMenuItem.Checked Then ShowBigView() Else BigViewMenuItem.Checked = True
-        If AdjustFormSizeH.Checked Then AppState.Navigator.FitWindowToImage()
+        If AdjustFormSizeH.Checked Then AppState.BigView.FitWindowToImage()
     End Sub
 
     Private Function SizeText(ByVal bytes As Long) As String
@@ -238,11 +238,11 @@ Public Class MainForm
         ListTimer.Stop()
         If ListPending = False Then Return
         ListPending = False
-        AppState.ItemList._listFilePath = PendingListFile
-        AppState.ItemList._cancelRequested = False
-        AppState.ItemList.Show()
-        AppState.ItemList.AppendList()
-        AppState.ItemList.Hide()
+        AppState.ListForm._listFilePath = PendingListFile
+        AppState.ListForm._cancelRequested = False
+        AppState.ListForm.Show()
+        AppState.ListForm.AppendList()
+        AppState.ListForm.Hide()
         If ImageStore.iListFilesVolume >= 1 Then
             PictureBox1.ContextMenuStrip = ListContextMenu
             OpenImage(ImageStore.rListFiles(1).sAddress)
@@ -254,11 +254,11 @@ Public Class MainForm
             dialog.FileName = AppState.ItemListFile
             dialog.Filter = "*" & ListExtension & "|*" & ListExtension
             If dialog.ShowDialog() <> DialogResult.OK Then Return
-            AppState.ItemList._listFilePath = dialog.FileName
+            AppState.ListForm._listFilePath = dialog.FileName
         End Using
-        AppState.ItemList.Show()
-        AppState.ItemList.SaveList()
-        AppState.ItemList.Hide()
+        AppState.ListForm.Show()
+        AppState.ListForm.SaveList()
+        AppState.ListForm.Hide()
     End Sub
 
 End Class

@@ -6,7 +6,7 @@ Public Class BigViewTests
 
     Private ReadOnly Property View As BigViewForm
         Get
-            Return AppState.Navigator
+            Return AppState.BigView
         End Get
     End Property
 

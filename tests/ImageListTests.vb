@@ -10,7 +10,7 @@ Public Class ImageListTests
     End Function
 
     Private Function Load(ByVal listPath As String, Optional ByVal form As ImageListForm = Nothing) As String()
-        form = If(form, AppState.ItemList)
+        form = If(form, AppState.ListForm)
         form._listFilePath = listPath
         form._cancelRequested = False
         form.AppendList()
@@ -26,9 +26,9 @@ Public Class ImageListTests
                    Dim a As String = Ui.Png(folder, "a.png", 4, 3)
                    Dim list As String = ListFile(Path.Combine(folder, "list.dat"), c, Path.Combine(folder, "gone.png"), a, c)
                    Ui.Main().PictureBox1.ContextMenuStrip = Nothing
-                   AppState.ItemList._cancelRequested = True
+                   AppState.ListForm._cancelRequested = True
                    Ui.Drop(list)
-                   Assert.True(AppState.MainWindow.IsDisposed)
+                   Assert.True(AppState.Tray.IsDisposed)
                    Ui.WaitFor(Function() ImageStore.iListFilesVolume > 0)
                    Assert.Equal({c, a}, Ui.Entries())
                    Assert.Equal(c, Ui.Main().ImagePath)
@@ -62,16 +62,16 @@ Public Class ImageListTests
                    Dim a As String = Ui.Png(folder, "a.png", 4, 3)
                    Ui.Drop(folder)
                    Dim saved As String = Path.Combine(folder, "saved.dat")
-                   AppState.ItemList._listFilePath = saved
-                   AppState.ItemList.SaveList()
+                   AppState.ListForm._listFilePath = saved
+                   AppState.ListForm.SaveList()
                    Ui.ClearList()
                    Assert.Equal({a, b}, Load(saved))
 
                    Ui.ClearList()
                    Ui.Drop(a)
                    Dim oneEntry As String = Path.Combine(folder, "single.dat")
-                   AppState.ItemList._listFilePath = oneEntry
-                   AppState.ItemList.SaveList()
+                   AppState.ListForm._listFilePath = oneEntry
+                   AppState.ListForm.SaveList()
                    Assert.False(File.Exists(oneEntry))
                End Sub)
     End Sub

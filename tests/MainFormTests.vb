@@ -6,13 +6,13 @@ Public Class MainFormTests
                    Dim main As MainForm = Ui.Main()
                    main.BigViewMenuItem.Checked = True
                    main.BigViewMenuItem.PerformClick()
-                   Assert.False(AppState.Navigator.Visible)
-                   Assert.False(AppState.Navigator.RefreshTimer.Enabled)
+                   Assert.False(AppState.BigView.Visible)
+                   Assert.False(AppState.BigView.RefreshTimer.Enabled)
                    main.BigViewMenuItem.PerformClick()
-                   Assert.True(AppState.Navigator.Visible)
-                   Assert.Equal(FormWindowState.Normal, AppState.Navigator.WindowState)
-                   Assert.True(AppState.Navigator.RefreshTimer.Enabled)
-                   Assert.Equal(1.0, AppState.Navigator.Opacity, 2)
+                   Assert.True(AppState.BigView.Visible)
+                   Assert.Equal(FormWindowState.Normal, AppState.BigView.WindowState)
+                   Assert.True(AppState.BigView.RefreshTimer.Enabled)
+                   Assert.Equal(1.0, AppState.BigView.Opacity, 2)
                End Sub)
     End Sub
 
@@ -22,9 +22,9 @@ Public Class MainFormTests
                    Dim main As MainForm = Ui.Main()
                    main.AdjustFormSizeH.Checked = False
                    Ui.Drop(Ui.Png(Ui.NewFolder(), "a.png", 200, 150))
-                   AppState.Navigator.ClientSize = New Size(300, 300)
+                   AppState.BigView.ClientSize = New Size(300, 300)
                    main.AdjustFormSizeH.PerformClick()
-                   Assert.Equal(New Size(200, 150), AppState.Navigator.ClientSize)
+                   Assert.Equal(New Size(200, 150), AppState.BigView.ClientSize)
                    main.AdjustFormSizeH.Checked = False
                End Sub)
     End Sub
@@ -40,8 +40,8 @@ Public Class MainFormTests
                    Assert.Equal(0, AppState.StartIndex)
                    Assert.Equal({area.X, area.Width, area.Y, area.Height}, {AppState.LastIndex, AppState.PageIndex, AppState.MaxItems, AppState.ItemTotal})
                    main.BigViewMenuItem.Checked = True
-                   AppState.Navigator.Location = New Point(area.Right + 500, area.Bottom + 500)
-                   Assert.Equal(New Point(area.Right - AppState.Navigator.Width, area.Bottom - AppState.Navigator.Height), AppState.Navigator.Location)
+                   AppState.BigView.Location = New Point(area.Right + 500, area.Bottom + 500)
+                   Assert.Equal(New Point(area.Right - AppState.BigView.Width, area.Bottom - AppState.BigView.Height), AppState.BigView.Location)
                End Sub)
     End Sub
 

@@ -41,7 +41,7 @@ Public Class ShortcutTests
     Public Sub IconLocationIsCutAtItsIndex()
         Ui.Run(Sub()
                    Dim target As String = "", icon As String = "", exists As Boolean
-                   AppState.MainWindow.ResolveShortcut(Shortcut("/nowhere/x.png"), target, icon, exists)
+                   AppState.Tray.ResolveShortcut(Shortcut("/nowhere/x.png"), target, icon, exists)
                    Assert.Equal("/nowhere/x.png", target)
                    Assert.Equal("shell32.dll", icon)
                    Assert.False(exists)

@@ -4,8 +4,8 @@ Public Class StartTests
     Public Sub StartOpensMainFormTrayAndDot()
         Ui.Run(Sub()
                    Assert.True(Ui.Main().Visible)
-                   Assert.True(AppState.MainWindow.Visible)
-                   Assert.True(AppState.Renderer.Visible)
+                   Assert.True(AppState.Tray.Visible)
+                   Assert.True(AppState.Dot.Visible)
                End Sub)
     End Sub
 

@@ -11,7 +11,7 @@ Public Class TrayTests
                    Assert.Equal(gif, main.ImagePath)
                    Assert.Equal(3, main.コマ数)
                    Assert.Equal(1.5, main.GifAnimeTime, 3)
-                   Dim view As BigViewForm = AppState.Navigator
+                   Dim view As BigViewForm = AppState.BigView
                    Assert.Equal({8, 6}, {view._originalWidth, view._originalHeight})
                    Assert.Equal("anim.gif", view._infoText)
                    Assert.Equal(132, view._fileSize)
@@ -22,7 +22,7 @@ Public Class TrayTests
                    Assert.Equal(Color.Red.ToArgb(), AppState.PlaceholderImage.GetPixel(0, 0).ToArgb())
                    Assert.Same(AppState.PlaceholderImage, main.PictureBox1.Image)
                    Assert.True(view.Visible)
-                   Assert.Equal(New Size(8, 6), AppState.MainWindow.ImageBox.Image.Size)
+                   Assert.Equal(New Size(8, 6), AppState.Tray.ImageBox.Image.Size)
                    Assert.Same(main.ListContextMenu, main.PictureBox1.ContextMenuStrip)
                End Sub)
     End Sub
@@ -71,7 +71,7 @@ Public Class TrayTests
     <Fact>
     Public Sub DraggingKeepsTheTrayInsideTheWorkingArea()
         Ui.Run(Sub()
-                   Dim tray As TrayForm = AppState.MainWindow
+                   Dim tray As TrayForm = AppState.Tray
                    Ui.Handle(tray, "ImageBox_MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 10, 10, 0))
                    Ui.Handle(tray, "ImageBox_MouseMove", New MouseEventArgs(MouseButtons.Left, 0, 30, 25, 0))
                    Assert.Equal(New Point(tray._formLeft, tray._formTop), tray.Location)
@@ -85,9 +85,9 @@ Public Class TrayTests
     <Fact>
     Public Sub CloseButtonClosesTheTray()
         Ui.Run(Sub()
-                   AppState.MainWindow.CloseButton.PerformClick()
+                   AppState.Tray.CloseButton.PerformClick()
                    Assert.False(AppState.ShowTray)
-                   Assert.True(AppState.MainWindow.IsDisposed)
+                   Assert.True(AppState.Tray.IsDisposed)
                    Ui.ReopenTray()
                End Sub)
     End Sub

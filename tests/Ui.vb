@@ -52,7 +52,7 @@ Module Ui
     ''' </summary>
     Sub Drop(ByVal path As String)
         Dim data As New DataObject(DataFormats.FileDrop, New String() {path})
-        AppState.MainWindow.LoadDroppedFile(AppState.MainWindow.ImageBox, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+        AppState.Tray.LoadDroppedFile(AppState.Tray.ImageBox, New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
     End Sub
 
     ''' <summary>
@@ -60,8 +60,8 @@ Module Ui
     ''' </summary>
     Sub ReopenTray()
         AppState.ShowTray = True
-        AppState.MainWindow = New TrayForm()
-        AppState.MainWindow.Show()
+        AppState.Tray = New TrayForm()
+        AppState.Tray.Show()
     End Sub
 
     Sub ClearList()
