@@ -22,11 +22,11 @@ Module AppState
 
     Public ItemListFile As String = "Meltara項目一覧.dat"
 
-    Public ScaleFactor As Single = 1
+    Public PlaybackSpeed As Single = 1
 
     Public IsDirty As Boolean = False
 
-    Public PlaceholderImage As New Bitmap(100, 75)     ' 縮小後のサイズで作成
+    Public CurrentFrame As New Bitmap(100, 75)     ' 縮小後のサイズで作成
 
     ''' <summary>
     ''' Shares values 0 to 4 with QualityLevel, where Mosaic is named WeakMosaic, so a cast by value
@@ -54,22 +54,22 @@ Module AppState
 
     Public IsLoading As Boolean = False
 
-    Public StartIndex As Integer = 0
-    Public StepSize As Integer = 1
+    Public MonitorIndex As Integer = 0
+    Public QualityIndex As Integer = 1
 
-    Public ColumnCount As Integer
-    Public RowCount As Integer
+    Public FittedWidth As Integer
+    Public FittedHeight As Integer
 
     Public IsSorted As Boolean = False
 
-    Public ThumbnailWidth As Integer
-    Public ThumbnailHeight As Integer
-    Public SelectedIndex As Integer
-    Public ScrollOffset As Integer
-    Public PageIndex As Integer
-    Public ItemTotal As Integer
-    Public LastIndex As Integer
-    Public MaxItems As Integer
+    Public LoadingWidth As Integer
+    Public LoadingHeight As Integer
+    Public LoadingLeft As Integer
+    Public LoadingTop As Integer
+    Public MonitorWidth As Integer
+    Public MonitorHeight As Integer
+    Public MonitorLeft As Integer
+    Public MonitorTop As Integer
 
     Public IsFullscreen As Boolean = False
 

@@ -40,12 +40,12 @@ Partial Class BigViewForm
         Me.FrameLessItem = New System.Windows.Forms.ToolStripMenuItem
         Me.PauseButton = New System.Windows.Forms.Button
         Me.RefreshTimer = New System.Windows.Forms.Timer(Me.components)
-        Me.ZoomTrackBar = New System.Windows.Forms.TrackBar
+        Me.SpeedTrackBar = New System.Windows.Forms.TrackBar
         Me.SkipFramesCheck = New System.Windows.Forms.CheckBox
         Me.InfoPanel = New System.Windows.Forms.Panel
         CType(Me.ImageView, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.ContextMenu.SuspendLayout()
-        CType(Me.ZoomTrackBar, System.ComponentModel.ISupportInitialize).BeginInit()
+        CType(Me.SpeedTrackBar, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.InfoPanel.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -160,16 +160,16 @@ Partial Class BigViewForm
         '
         Me.RefreshTimer.Interval = 120
         '
-        'ZoomTrackBar
+        'SpeedTrackBar
         '
-        Me.ZoomTrackBar.LargeChange = 25
-        Me.ZoomTrackBar.Location = New System.Drawing.Point(0, 0)
-        Me.ZoomTrackBar.Maximum = 100
-        Me.ZoomTrackBar.Minimum = -100
-        Me.ZoomTrackBar.Name = "TrackBar1"
-        Me.ZoomTrackBar.Size = New System.Drawing.Size(136, 45)
-        Me.ZoomTrackBar.TabIndex = 2
-        Me.ZoomTrackBar.TickFrequency = 50
+        Me.SpeedTrackBar.LargeChange = 25
+        Me.SpeedTrackBar.Location = New System.Drawing.Point(0, 0)
+        Me.SpeedTrackBar.Maximum = 100
+        Me.SpeedTrackBar.Minimum = -100
+        Me.SpeedTrackBar.Name = "TrackBar1"
+        Me.SpeedTrackBar.Size = New System.Drawing.Size(136, 45)
+        Me.SpeedTrackBar.TabIndex = 2
+        Me.SpeedTrackBar.TickFrequency = 50
         '
         'SkipFramesCheck
         '
@@ -185,7 +185,7 @@ Partial Class BigViewForm
         'InfoPanel
         '
         Me.InfoPanel.Controls.Add(Me.SkipFramesCheck)
-        Me.InfoPanel.Controls.Add(Me.ZoomTrackBar)
+        Me.InfoPanel.Controls.Add(Me.SpeedTrackBar)
         Me.InfoPanel.Location = New System.Drawing.Point(168, 232)
         Me.InfoPanel.Name = "Panel1"
         Me.InfoPanel.Size = New System.Drawing.Size(136, 64)
@@ -212,7 +212,7 @@ Partial Class BigViewForm
         Me.WindowState = System.Windows.Forms.FormWindowState.Minimized
         CType(Me.ImageView, System.ComponentModel.ISupportInitialize).EndInit()
         Me.ContextMenu.ResumeLayout(False)
-        CType(Me.ZoomTrackBar, System.ComponentModel.ISupportInitialize).EndInit()
+        CType(Me.SpeedTrackBar, System.ComponentModel.ISupportInitialize).EndInit()
         Me.InfoPanel.ResumeLayout(False)
         Me.InfoPanel.PerformLayout()
         Me.ResumeLayout(False)
@@ -224,7 +224,7 @@ Partial Class BigViewForm
     Friend WithEvents InfoItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PauseButton As System.Windows.Forms.Button
     Friend WithEvents RefreshTimer As System.Windows.Forms.Timer
-    Friend WithEvents ZoomTrackBar As System.Windows.Forms.TrackBar
+    Friend WithEvents SpeedTrackBar As System.Windows.Forms.TrackBar
     Friend WithEvents SkipFramesCheck As System.Windows.Forms.CheckBox
     Friend WithEvents InfoPanel As System.Windows.Forms.Panel
     Friend WithEvents LargeViewItem As System.Windows.Forms.ToolStripMenuItem

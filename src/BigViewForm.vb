@@ -125,8 +125,8 @@ Public Class BigViewForm
 
         My.Forms.MainForm.SyncMonitorSettings()
 
-        ' QualityNames is indexed by the same numbers that the quality handlers store in StepSize
-        ' (1 to 8), so this list and those handlers must change together.
+        ' QualityNames is indexed by the same numbers that the quality handlers store in
+        ' QualityIndex (1 to 8), so this list and those handlers must change together.
         QualityNormalItem.Text = AppState.QualityNames(1)
         QualityMosaicItem.Text = AppState.QualityNames(2)
         QualityLowItem.Text = AppState.QualityNames(3)
@@ -159,20 +159,20 @@ Public Class BigViewForm
         w = Me.Width
         h = Me.Height
         ' Keeps the whole window inside one of two boxes:
-        ' SelectedIndex..SelectedIndex+ThumbnailWidth by
-        ' ScrollOffset..ScrollOffset+ThumbnailHeight while IsLoading is set, else
-        ' LastIndex..LastIndex+PageIndex by MaxItems..MaxItems+ItemTotal.
+        ' LoadingLeft..LoadingLeft+LoadingWidth by
+        ' LoadingTop..LoadingTop+LoadingHeight while IsLoading is set, else
+        ' MonitorLeft..MonitorLeft+MonitorWidth by MonitorTop..MonitorTop+MonitorHeight.
         If AppState.IsLoading = True Then
-            If newLeft < AppState.SelectedIndex Then newLeft = AppState.SelectedIndex : adjusted = True
-            If newLeft + w > AppState.SelectedIndex + AppState.ThumbnailWidth Then newLeft = AppState.SelectedIndex + AppState.ThumbnailWidth - w : adjusted = True
-            If newTop < AppState.ScrollOffset Then newTop = AppState.ScrollOffset : adjusted = True
-            If newTop + h > AppState.ScrollOffset + AppState.ThumbnailHeight Then newTop = AppState.ScrollOffset + AppState.ThumbnailHeight - h : adjusted = True
+            If newLeft < AppState.LoadingLeft Then newLeft = AppState.LoadingLeft : adjusted = True
+            If newLeft + w > AppState.LoadingLeft + AppState.LoadingWidth Then newLeft = AppState.LoadingLeft + AppState.LoadingWidth - w : adjusted = True
+            If newTop < AppState.LoadingTop Then newTop = AppState.LoadingTop : adjusted = True
+            If newTop + h > AppState.LoadingTop + AppState.LoadingHeight Then newTop = AppState.LoadingTop + AppState.LoadingHeight - h : adjusted = True
             If adjusted = True Then Me.Location = New Point(newLeft, newTop)
         Else
-            If newLeft < AppState.LastIndex Then newLeft = AppState.LastIndex : adjusted = True
-            If newLeft + w > AppState.LastIndex + AppState.PageIndex Then newLeft = AppState.LastIndex + AppState.PageIndex - w : adjusted = True
-            If newTop < AppState.MaxItems Then newTop = AppState.MaxItems : adjusted = True
-            If newTop + h > AppState.MaxItems + AppState.ItemTotal Then newTop = AppState.MaxItems + AppState.ItemTotal - h : adjusted = True
+            If newLeft < AppState.MonitorLeft Then newLeft = AppState.MonitorLeft : adjusted = True
+            If newLeft + w > AppState.MonitorLeft + AppState.MonitorWidth Then newLeft = AppState.MonitorLeft + AppState.MonitorWidth - w : adjusted = True
+            If newTop < AppState.MonitorTop Then newTop = AppState.MonitorTop : adjusted = True
+            If newTop + h > AppState.MonitorTop + AppState.MonitorHeight Then newTop = AppState.MonitorTop + AppState.MonitorHeight - h : adjusted = True
             If adjusted = True Then Me.Location = New Point(newLeft, newTop)
         End If
 
@@ -243,13 +243,13 @@ Public Class BigViewForm
     End Sub
 
     ''' <summary>
-    ''' A size that matches neither ColumnCount/RowCount nor the placeholder image counts as a
+    ''' A size that matches neither FittedWidth/FittedHeight nor the current frame counts as a
     ''' manual resize, so the fit-to-image checks are cleared.
     ''' </summary>
     Private Sub BigViewForm_ResizeEnd(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.ResizeEnd
-        If Me.ImageView.Width = AppState.ColumnCount And Me.ImageView.Height = AppState.RowCount Then
+        If Me.ImageView.Width = AppState.FittedWidth And Me.ImageView.Height = AppState.FittedHeight Then
         Else
-            If Me.ImageView.Width = AppState.PlaceholderImage.Width And Me.ImageView.Height = AppState.PlaceholderImage.Height Then
+            If Me.ImageView.Width = AppState.CurrentFrame.Width And Me.ImageView.Height = AppState.CurrentFrame.Height Then
                 Exit Sub
             End If
             If My.Forms.MainForm.AdjustFormSizeH.Checked = True Then
@@ -435,19 +435,19 @@ Public Class BigViewForm
                 If deltaX <> 0 Or deltaY <> 0 Then
                     ' Each axis has three cases: snap to the low bound, snap so the far edge meets
                     ' the high bound, or move freely.
-                    If _formLeft + deltaX <= AppState.SelectedIndex Then
-                        _formLeft = 0 + AppState.SelectedIndex
-                    ElseIf _formLeft + deltaX + _formWidth >= AppState.SelectedIndex + AppState.ThumbnailWidth Then
-                        _formLeft = 0 - _formWidth + AppState.SelectedIndex + AppState.ThumbnailWidth
-                    ElseIf _formLeft + deltaX > AppState.SelectedIndex And _formLeft + deltaX + _formWidth < AppState.SelectedIndex + AppState.ThumbnailWidth Then
+                    If _formLeft + deltaX <= AppState.LoadingLeft Then
+                        _formLeft = 0 + AppState.LoadingLeft
+                    ElseIf _formLeft + deltaX + _formWidth >= AppState.LoadingLeft + AppState.LoadingWidth Then
+                        _formLeft = 0 - _formWidth + AppState.LoadingLeft + AppState.LoadingWidth
+                    ElseIf _formLeft + deltaX > AppState.LoadingLeft And _formLeft + deltaX + _formWidth < AppState.LoadingLeft + AppState.LoadingWidth Then
                         _formLeft = _formLeft + deltaX
                     End If
 
-                    If _formTop + deltaY <= AppState.ScrollOffset Then
-                        _formTop = 0 + AppState.ScrollOffset
-                    ElseIf _formTop + deltaY + _formHeight >= AppState.ScrollOffset + AppState.ThumbnailHeight Then
-                        _formTop = 0 - _formHeight + AppState.ScrollOffset + AppState.ThumbnailHeight
-                    ElseIf _formTop + deltaY > AppState.ScrollOffset And _formTop + deltaY + _formHeight < AppState.ScrollOffset + AppState.ThumbnailHeight Then
+                    If _formTop + deltaY <= AppState.LoadingTop Then
+                        _formTop = 0 + AppState.LoadingTop
+                    ElseIf _formTop + deltaY + _formHeight >= AppState.LoadingTop + AppState.LoadingHeight Then
+                        _formTop = 0 - _formHeight + AppState.LoadingTop + AppState.LoadingHeight
+                    ElseIf _formTop + deltaY > AppState.LoadingTop And _formTop + deltaY + _formHeight < AppState.LoadingTop + AppState.LoadingHeight Then
                         _formTop = _formTop + deltaY
                     End If
 
@@ -464,18 +464,18 @@ Public Class BigViewForm
 
                     ' Here a crossing of the low bound snaps to 0 and the high bound is the
                     ' working-area size taken at load.
-                    If _formLeft + deltaX <= AppState.LastIndex Then
+                    If _formLeft + deltaX <= AppState.MonitorLeft Then
                         _formLeft = 0
                     ElseIf _formLeft + deltaX + _formWidth >= _screenWidth Then
                         _formLeft = _screenWidth - _formWidth
-                    ElseIf _formLeft + deltaX > AppState.LastIndex And _formLeft + deltaX + _formWidth < _screenWidth Then
+                    ElseIf _formLeft + deltaX > AppState.MonitorLeft And _formLeft + deltaX + _formWidth < _screenWidth Then
                         _formLeft = _formLeft + deltaX
                     End If
-                    If _formTop + deltaY <= AppState.MaxItems Then
+                    If _formTop + deltaY <= AppState.MonitorTop Then
                         _formTop = 0
                     ElseIf _formTop + deltaY + _formHeight >= _screenHeight Then
                         _formTop = _screenHeight - _formHeight
-                    ElseIf _formTop + deltaY > AppState.MaxItems And _formTop + deltaY + _formHeight < _screenHeight Then
+                    ElseIf _formTop + deltaY > AppState.MonitorTop And _formTop + deltaY + _formHeight < _screenHeight Then
                         _formTop = _formTop + deltaY
                     End If
                     Me.Location = New Point(_formLeft, _formTop)
@@ -504,11 +504,11 @@ Public Class BigViewForm
     End Sub
 
     ''' <summary>
-    ''' In Normal mode (StepSize 1) the PictureBox itself shows the frame and only its outline is
-    ''' drawn here. Other modes draw the placeholder with the chosen quality.
+    ''' In Normal mode (QualityIndex 1) the PictureBox itself shows the frame and only its outline
+    ''' is drawn here. Other modes draw the current frame with the chosen quality.
     ''' </summary>
     Private Sub ImageView_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ImageView.Paint
-        If AppState.StepSize = 1 Then
+        If AppState.QualityIndex = 1 Then
             DrawImageFrame(e.Graphics)
         Else
             DrawImageFitted(e.Graphics)
@@ -643,8 +643,8 @@ Public Class BigViewForm
 
     ''' <summary>
     ''' Sizes the client area to the original frame size, shrunk to the working area of the screen
-    ''' at ScreenList index StartIndex, keeping aspect. The static flag blocks re-entry through the
-    ''' resize events that ClientSize raises.
+    ''' at ScreenList index MonitorIndex, keeping aspect. The static flag blocks re-entry through
+    ''' the resize events that ClientSize raises.
     ''' </summary>
     Public Sub FitWindowToImage()
         Dim clientWidth As Integer, clientHeight As Integer, formWidth As Integer, formHeight As Integer
@@ -655,7 +655,7 @@ Public Class BigViewForm
         Static busy As Boolean = False
         If busy Then Return
         busy = True
-        targetScreen = CType(My.Forms.MainForm.ScreenList.Items(AppState.StartIndex), Screen)
+        targetScreen = CType(My.Forms.MainForm.ScreenList.Items(AppState.MonitorIndex), Screen)
         area = targetScreen.WorkingArea
         formWidth = Me.Width
         formHeight = Me.Height
@@ -738,15 +738,15 @@ Public Class BigViewForm
 
     ''' <summary>
     ''' Advances the animation on the main form. Normal mode shows the new frame by giving the
-    ''' PictureBox a copy of the placeholder. Other modes repaint through Paint.
+    ''' PictureBox a copy of the current frame. Other modes repaint through Paint.
     ''' </summary>
     Private Sub RefreshTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RefreshTimer.Tick
         My.Forms.MainForm.ThreadsStop = True
         Call My.Forms.MainForm.ImageAnimetion()
         If My.Forms.MainForm.ImageChanged = True Then
-            If AppState.StepSize = 1 Then
+            If AppState.QualityIndex = 1 Then
                 Dim oldImage As Image = ImageView.Image
-                ImageView.Image = CType(AppState.PlaceholderImage.Clone(), Image)
+                ImageView.Image = CType(AppState.CurrentFrame.Clone(), Image)
                 If oldImage IsNot Nothing Then oldImage.Dispose()
             Else
                 ImageView.Refresh()
@@ -761,11 +761,11 @@ Public Class BigViewForm
 
     End Sub
 
-    Private Sub ZoomTrackBar_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomTrackBar.MouseEnter
-        ZoomTrackBar.Focus()
+    Private Sub SpeedTrackBar_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpeedTrackBar.MouseEnter
+        SpeedTrackBar.Focus()
     End Sub
 
-    Private Sub ZoomTrackBar_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomTrackBar.MouseLeave
+    Private Sub SpeedTrackBar_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpeedTrackBar.MouseLeave
         _lastInteraction = Now
     End Sub
 
@@ -773,23 +773,23 @@ Public Class BigViewForm
     ''' On release the slider snaps down to a multiple of 25. Int floors, so 37 becomes 25 and -30
     ''' becomes -50.
     ''' </summary>
-    Private Sub ZoomTrackBar_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ZoomTrackBar.MouseUp
-        Dim value As Single = ZoomTrackBar.Value
+    Private Sub SpeedTrackBar_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles SpeedTrackBar.MouseUp
+        Dim value As Single = SpeedTrackBar.Value
         value = Int(value / 25) * 25
-        ZoomTrackBar.Value = CInt(value)
-        ApplyZoom(value)
+        SpeedTrackBar.Value = CInt(value)
+        ApplySpeed(value)
     End Sub
 
-    Private Sub ZoomTrackBar_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles ZoomTrackBar.Scroll
-        Dim value As Single = ZoomTrackBar.Value
-        ApplyZoom(value)
+    Private Sub SpeedTrackBar_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpeedTrackBar.Scroll
+        Dim value As Single = SpeedTrackBar.Value
+        ApplySpeed(value)
     End Sub
 
     ''' <summary>
     ''' Maps slider -100..100 to 2^(v/50), truncated to two decimals: -100 gives 0.25, 0 gives 1, 25
     ''' gives 1.41, 100 gives 4.
     ''' </summary>
-    Private Sub ApplyZoom(ByVal value As Object)
+    Private Sub ApplySpeed(ByVal value As Object)
         Static maxValue As Integer = 0
         Static minValue As Integer = 0
         If value > maxValue Or value < minValue Then
@@ -798,7 +798,7 @@ Public Class BigViewForm
         End If
         value = 2 ^ (value / 100 * 2)
         value = Int(value * 100) / 100
-        AppState.ScaleFactor = CSng(value)
+        AppState.PlaybackSpeed = CSng(value)
         _lastInteraction = Now
     End Sub
 
@@ -839,8 +839,8 @@ Public Class BigViewForm
     End Sub
 
     ''' <summary>
-    ''' Draws the placeholder letterboxed into the view with the main form's quality setting for
-    ''' StepSize. The outline is 1 px smaller so it stays inside the drawn area.
+    ''' Draws the current frame letterboxed into the view with the main form's quality setting for
+    ''' QualityIndex. The outline is 1 px smaller so it stays inside the drawn area.
     ''' </summary>
     Private Sub DrawImageFitted(ByRef g As System.Drawing.Graphics)
         Dim imageWidth As Integer, imageHeight As Integer
@@ -849,13 +849,13 @@ Public Class BigViewForm
         Dim drawLeft As Integer, drawRight As Integer
         Dim originY As Integer = 0
         Dim viewHeight As Integer = ImageView.Height
-        imageWidth = AppState.PlaceholderImage.Width
-        imageHeight = AppState.PlaceholderImage.Height
+        imageWidth = AppState.CurrentFrame.Width
+        imageHeight = AppState.CurrentFrame.Height
         Dim drawTop As Integer, drawBottom As Integer
         MapPoint(0, 0, drawLeft, drawTop, viewWidth, viewHeight, imageWidth, imageHeight)
         MapPoint(imageWidth, imageHeight, drawRight, drawBottom, viewWidth, viewHeight, imageWidth, imageHeight)
-        My.Forms.MainForm.ApplyQuality(g, AppState.StepSize)
-        g.DrawImage(AppState.PlaceholderImage, drawLeft, drawTop, drawRight - drawLeft, drawBottom - drawTop)
+        My.Forms.MainForm.ApplyQuality(g, AppState.QualityIndex)
+        g.DrawImage(AppState.CurrentFrame, drawLeft, drawTop, drawRight - drawLeft, drawBottom - drawTop)
         g.DrawRectangle(Pens.Gray, drawLeft, drawTop, drawRight - drawLeft - 1, drawBottom - drawTop - 1)
     End Sub
 
@@ -866,8 +866,8 @@ Public Class BigViewForm
         Dim drawLeft As Integer, drawRight As Integer
         Dim originY As Integer = 0
         Dim viewHeight As Integer = ImageView.Height
-        imageWidth = AppState.PlaceholderImage.Width
-        imageHeight = AppState.PlaceholderImage.Height
+        imageWidth = AppState.CurrentFrame.Width
+        imageHeight = AppState.CurrentFrame.Height
         Dim drawTop As Integer, drawBottom As Integer
         MapPoint(0, 0, drawLeft, drawTop, viewWidth, viewHeight, imageWidth, imageHeight)
         MapPoint(imageWidth, imageHeight, drawRight, drawBottom, viewWidth, viewHeight, imageWidth, imageHeight)
@@ -903,47 +903,47 @@ Public Class BigViewForm
     End Sub
 
     Public Sub HandleQualityNormalClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityNormalItem.Click
-        AppState.StepSize = 1
+        AppState.QualityIndex = 1
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityMosaicItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityMosaicItem.Click
-        AppState.StepSize = 2
+        AppState.QualityIndex = 2
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityLowItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityLowItem.Click
-        AppState.StepSize = 3
+        AppState.QualityIndex = 3
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityHighItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityHighItem.Click
-        AppState.StepSize = 4
+        AppState.QualityIndex = 4
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomDownItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomDownItem.Click
-        AppState.StepSize = 7
+        AppState.QualityIndex = 7
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomDown2Item_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomDown2Item.Click
-        AppState.StepSize = 8
+        AppState.QualityIndex = 8
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomUpItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomUpItem.Click
-        AppState.StepSize = 5
+        AppState.QualityIndex = 5
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomUp2Item_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomUp2Item.Click
-        AppState.StepSize = 6
+        AppState.QualityIndex = 6
         UpdateQualityChecks()
     End Sub
 
     ''' <summary>
-    ''' Exactly one quality item ends up checked. An unknown StepSize checks Normal.
+    ''' Exactly one quality item ends up checked. An unknown QualityIndex checks Normal.
     ''' </summary>
     Private Sub UpdateQualityChecks()
         Me.QualityMosaicItem.Checked = False
@@ -954,7 +954,7 @@ Public Class BigViewForm
         Me.QualityZoomUp2Item.Checked = False
         Me.QualityZoomDownItem.Checked = False
         Me.QualityZoomDown2Item.Checked = False
-        Select Case AppState.StepSize
+        Select Case AppState.QualityIndex
             Case 1
                 Me.QualityNormalItem.Checked = True
             Case 2
@@ -980,8 +980,8 @@ Public Class BigViewForm
         Dim oldImage As Image = ImageView.Image
         ImageView.Image = CType(_blankImage.Clone(), Image)
         If oldImage IsNot Nothing Then oldImage.Dispose()
-        ' AppState.StepSize must be a valid index into QualityNames.
-        _qualityText = "画像品質 : " & AppState.QualityNames(AppState.StepSize) '今現在の表示している画像品質
+        ' AppState.QualityIndex must be a valid index into QualityNames.
+        _qualityText = "画像品質 : " & AppState.QualityNames(AppState.QualityIndex) '今現在の表示している画像品質
     End Sub
 
     Private Sub FrameLessItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FrameLessItem.Click

@@ -57,7 +57,7 @@ Public Class MainForm
 
     Private Sub MainForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ScreenList.Items.AddRange(Screen.AllScreens)
-        ScreenList.SelectedIndex = AppState.StartIndex
+        ScreenList.SelectedIndex = AppState.MonitorIndex
         If AppState.ShowTray Then AppState.Tray.Show()
         AppState.Dot.Show()
     End Sub
@@ -71,7 +71,7 @@ Public Class MainForm
     End Sub
 
     Private Sub ScreenList_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ScreenList.SelectedIndexChanged
-        AppState.StartIndex = ScreenList.SelectedIndex
+        AppState.MonitorIndex = ScreenList.SelectedIndex
         SyncMonitorSettings()
     End Sub
 
@@ -80,11 +80,11 @@ Public Class MainForm
     ''' chosen screen.
     ''' </summary>
     Public Sub SyncMonitorSettings()
-        Dim area As Rectangle = CType(ScreenList.Items(AppState.StartIndex), Screen).WorkingArea
-        AppState.LastIndex = area.X
-        AppState.PageIndex = area.Width
-        AppState.MaxItems = area.Y
-        AppState.ItemTotal = area.Height
+        Dim area As Rectangle = CType(ScreenList.Items(AppState.MonitorIndex), Screen).WorkingArea
+        AppState.MonitorLeft = area.X
+        AppState.MonitorWidth = area.Width
+        AppState.MonitorTop = area.Y
+        AppState.MonitorHeight = area.Height
     End Sub
 
     Private Sub BigViewMenuItem_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles BigViewMenuItem.CheckedChanged
@@ -192,20 +192,20 @@ Public Class MainForm
     End Function
 
     Private Sub ShowFrame()
-        AppState.PlaceholderImage = New Bitmap(_image)
-        PictureBox1.Image = AppState.PlaceholderImage
+        AppState.CurrentFrame = New Bitmap(_image)
+        PictureBox1.Image = AppState.CurrentFrame
         ImageChanged = True
     End Sub
 
     ''' <summary>
     ''' Called on each tick of the big view: moves to the next frame once the current frame's delay
-    ''' has passed, the time between ticks scaled by AppState.ScaleFactor. With SkipFrames, frames
+    ''' has passed, the time between ticks scaled by AppState.PlaybackSpeed. With SkipFrames, frames
     ''' whose time has gone are skipped; without it, one frame a tick at most.
     ''' </summary>
     Public Sub ImageAnimetion()
         If _image Is Nothing OrElse コマ数 <= 1 Then Return
         Dim tick As DateTime = Now
-        _frameTime += (tick - _lastTick).TotalMilliseconds * AppState.ScaleFactor
+        _frameTime += (tick - _lastTick).TotalMilliseconds * AppState.PlaybackSpeed
         _lastTick = tick
         Dim frame As Integer = _frame
         Do While _frameTime >= _delays(frame)

@@ -15,7 +15,7 @@ Public Class BigViewTests
     ''' already faded in, so that the fade does not eat into the first frame.
     ''' </summary>
     Private Sub OpenGif()
-        AppState.StepSize = 1
+        AppState.QualityIndex = 1
         Ui.Main().BigViewMenuItem.Checked = True
         Ui.Drop(Ui.CopyData("anim.gif", Ui.NewFolder()))
     End Sub
@@ -56,24 +56,24 @@ Public Class BigViewTests
                    View.PauseButton.PerformClick()
                    Assert.Equal("再開", View.PauseButton.Text)
                    Ui.WaitFor(Function() False)
-                   Assert.Equal(Color.Red.ToArgb(), AppState.PlaceholderImage.GetPixel(0, 0).ToArgb())
+                   Assert.Equal(Color.Red.ToArgb(), AppState.CurrentFrame.GetPixel(0, 0).ToArgb())
                    View.PauseButton.PerformClick()
                    Assert.Equal("停止", View.PauseButton.Text)
-                   Ui.WaitFor(Function() AppState.PlaceholderImage.GetPixel(0, 0).ToArgb() <> Color.Red.ToArgb())
-                   Assert.Equal(Color.Lime.ToArgb(), AppState.PlaceholderImage.GetPixel(0, 0).ToArgb())
+                   Ui.WaitFor(Function() AppState.CurrentFrame.GetPixel(0, 0).ToArgb() <> Color.Red.ToArgb())
+                   Assert.Equal(Color.Lime.ToArgb(), AppState.CurrentFrame.GetPixel(0, 0).ToArgb())
                End Sub)
     End Sub
 
     <Fact>
     Public Sub SliderSpeedsThePlaybackUp()
         Ui.Run(Sub()
-                   View.ZoomTrackBar.Value = 50
-                   Ui.Handle(View, "ZoomTrackBar_Scroll")
-                   Assert.Equal(2.0F, AppState.ScaleFactor)
+                   View.SpeedTrackBar.Value = 50
+                   Ui.Handle(View, "SpeedTrackBar_Scroll")
+                   Assert.Equal(2.0F, AppState.PlaybackSpeed)
                    OpenGif()
                    Assert.Equal(Color.Lime.ToArgb(), TickAfter(170).ToArgb())
-                   View.ZoomTrackBar.Value = 0
-                   Ui.Handle(View, "ZoomTrackBar_Scroll")
+                   View.SpeedTrackBar.Value = 0
+                   Ui.Handle(View, "SpeedTrackBar_Scroll")
                End Sub)
     End Sub
 
@@ -104,7 +104,7 @@ Public Class BigViewTests
                            wanted.InterpolationMode = pair.Value
                            pair.Key.PerformClick()
                            Assert.Equal({pair.Key}, items.Where(Function(i) i.Checked))
-                           Ui.Main().ApplyQuality(g, AppState.StepSize)
+                           Ui.Main().ApplyQuality(g, AppState.QualityIndex)
                            Assert.Equal(wanted.InterpolationMode, g.InterpolationMode)
                        Next
                    End Using

@@ -34,11 +34,11 @@ Public Class MainFormTests
         Ui.Run(Sub()
                    Dim main As MainForm = Ui.Main()
                    Dim area As Rectangle = Screen.AllScreens(0).WorkingArea
-                   AppState.PageIndex = 0
+                   AppState.MonitorWidth = 0
                    main.ScreenList.SelectedIndex = 0
                    Ui.Handle(main, "ScreenList_SelectedIndexChanged")
-                   Assert.Equal(0, AppState.StartIndex)
-                   Assert.Equal({area.X, area.Width, area.Y, area.Height}, {AppState.LastIndex, AppState.PageIndex, AppState.MaxItems, AppState.ItemTotal})
+                   Assert.Equal(0, AppState.MonitorIndex)
+                   Assert.Equal({area.X, area.Width, area.Y, area.Height}, {AppState.MonitorLeft, AppState.MonitorWidth, AppState.MonitorTop, AppState.MonitorHeight})
                    main.BigViewMenuItem.Checked = True
                    AppState.BigView.Location = New Point(area.Right + 500, area.Bottom + 500)
                    Assert.Equal(New Point(area.Right - AppState.BigView.Width, area.Bottom - AppState.BigView.Height), AppState.BigView.Location)
