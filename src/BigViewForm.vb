@@ -127,14 +127,14 @@ Public Class BigViewForm
 
         ' QualityNames is indexed by the same numbers that the quality handlers store in
         ' QualityIndex (1 to 8), so this list and those handlers must change together.
-        QualityNormalItem.Text = AppState.QualityNames(1)
-        QualityMosaicItem.Text = AppState.QualityNames(2)
-        QualityLowItem.Text = AppState.QualityNames(3)
-        QualityHighItem.Text = AppState.QualityNames(4)
-        QualityZoomDownItem.Text = AppState.QualityNames(7)
-        QualityZoomDown2Item.Text = AppState.QualityNames(8)
-        QualityZoomUpItem.Text = AppState.QualityNames(5)
-        QualityZoomUp2Item.Text = AppState.QualityNames(6)
+        QualityNormalItem.Text = AppState.QualityNames(AppState.QualityLevel.Standard)
+        QualityMosaicItem.Text = AppState.QualityNames(AppState.QualityLevel.WeakMosaic)
+        QualityLowItem.Text = AppState.QualityNames(AppState.QualityLevel.Low)
+        QualityHighItem.Text = AppState.QualityNames(AppState.QualityLevel.High)
+        QualityZoomDownItem.Text = AppState.QualityNames(AppState.QualityLevel.HighQualityBilinear)
+        QualityZoomDown2Item.Text = AppState.QualityNames(AppState.QualityLevel.HighQualityBicubic)
+        QualityZoomUpItem.Text = AppState.QualityNames(AppState.QualityLevel.BilinearQuality)
+        QualityZoomUp2Item.Text = AppState.QualityNames(AppState.QualityLevel.BicubicQuality)
 
     End Sub
 
@@ -508,7 +508,7 @@ Public Class BigViewForm
     ''' is drawn here. Other modes draw the current frame with the chosen quality.
     ''' </summary>
     Private Sub ImageView_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles ImageView.Paint
-        If AppState.QualityIndex = 1 Then
+        If AppState.QualityIndex = AppState.QualityLevel.Standard Then
             DrawImageFrame(e.Graphics)
         Else
             DrawImageFitted(e.Graphics)
@@ -744,7 +744,7 @@ Public Class BigViewForm
         My.Forms.MainForm.ThreadsStop = True
         Call My.Forms.MainForm.ImageAnimetion()
         If My.Forms.MainForm.ImageChanged = True Then
-            If AppState.QualityIndex = 1 Then
+            If AppState.QualityIndex = AppState.QualityLevel.Standard Then
                 Dim oldImage As Image = ImageView.Image
                 ImageView.Image = CType(AppState.CurrentFrame.Clone(), Image)
                 If oldImage IsNot Nothing Then oldImage.Dispose()
@@ -903,42 +903,42 @@ Public Class BigViewForm
     End Sub
 
     Public Sub HandleQualityNormalClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityNormalItem.Click
-        AppState.QualityIndex = 1
+        AppState.QualityIndex = AppState.QualityLevel.Standard
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityMosaicItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityMosaicItem.Click
-        AppState.QualityIndex = 2
+        AppState.QualityIndex = AppState.QualityLevel.WeakMosaic
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityLowItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityLowItem.Click
-        AppState.QualityIndex = 3
+        AppState.QualityIndex = AppState.QualityLevel.Low
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityHighItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityHighItem.Click
-        AppState.QualityIndex = 4
+        AppState.QualityIndex = AppState.QualityLevel.High
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomDownItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomDownItem.Click
-        AppState.QualityIndex = 7
+        AppState.QualityIndex = AppState.QualityLevel.HighQualityBilinear
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomDown2Item_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomDown2Item.Click
-        AppState.QualityIndex = 8
+        AppState.QualityIndex = AppState.QualityLevel.HighQualityBicubic
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomUpItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomUpItem.Click
-        AppState.QualityIndex = 5
+        AppState.QualityIndex = AppState.QualityLevel.BilinearQuality
         UpdateQualityChecks()
     End Sub
 
     Private Sub QualityZoomUp2Item_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityZoomUp2Item.Click
-        AppState.QualityIndex = 6
+        AppState.QualityIndex = AppState.QualityLevel.BicubicQuality
         UpdateQualityChecks()
     End Sub
 
@@ -955,21 +955,21 @@ Public Class BigViewForm
         Me.QualityZoomDownItem.Checked = False
         Me.QualityZoomDown2Item.Checked = False
         Select Case AppState.QualityIndex
-            Case 1
+            Case AppState.QualityLevel.Standard
                 Me.QualityNormalItem.Checked = True
-            Case 2
+            Case AppState.QualityLevel.WeakMosaic
                 Me.QualityMosaicItem.Checked = True
-            Case 4
+            Case AppState.QualityLevel.High
                 Me.QualityHighItem.Checked = True
-            Case 3
+            Case AppState.QualityLevel.Low
                 Me.QualityLowItem.Checked = True
-            Case 5
+            Case AppState.QualityLevel.BilinearQuality
                 Me.QualityZoomUpItem.Checked = True
-            Case 6
+            Case AppState.QualityLevel.BicubicQuality
                 Me.QualityZoomUp2Item.Checked = True
-            Case 7
+            Case AppState.QualityLevel.HighQualityBilinear
                 Me.QualityZoomDownItem.Checked = True
-            Case 8
+            Case AppState.QualityLevel.HighQualityBicubic
                 Me.QualityZoomDown2Item.Checked = True
             Case Else
                 Me.QualityNormalItem.Checked = True
