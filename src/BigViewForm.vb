@@ -93,7 +93,6 @@ Public Class BigViewForm
     End Sub
 
     Private Sub BigViewForm_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        Dim keyChar As Char = e.KeyChar
     End Sub
 
     Private Sub BigViewForm_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
@@ -109,7 +108,6 @@ Public Class BigViewForm
         _borderWidth = Me.Width - Me.ClientSize.Width 'フォームの横幅　枠の長さ取得
         _borderHeight = Me.Height - Me.ClientSize.Height 'フォームの縦　幅の長さ取得
         _infoLevel = 0
-        Dim navigatorOffset As Integer = AppState.BigView.Left + AppState.BigView.Top
         ImageView.Width = Me.ClientSize.Width
         ImageView.Height = Me.ClientSize.Height
         ContextMenu.Font = My.Forms.MainForm.MainContextMenu.Font
@@ -190,11 +188,9 @@ Public Class BigViewForm
     End Sub
 
     Private Sub BigViewForm_MaximumSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MaximumSizeChanged
-        Dim unused As Integer = 0
     End Sub
 
     Private Sub BigViewForm_MinimumSizeChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MinimumSizeChanged
-        Dim unused As Integer = 0
     End Sub
 
     ''' <summary>
@@ -227,7 +223,6 @@ Public Class BigViewForm
         ImageView.Width = Me.ClientSize.Width
         ImageView.Height = Me.ClientSize.Height
 
-        Dim formState As Windows.Forms.FormWindowState = Me.WindowState
         _formWidth = Me.Width
         _formHeight = Me.Height
 
@@ -301,8 +296,8 @@ Public Class BigViewForm
         lastY = e.Y
         _mouseDownX = e.X
         _mouseDownY = e.Y
-        _downWidth = Me.Left * 0 + Me.Width
-        _downHeight = Me.Top * 0 + Me.Height
+        _downWidth = Me.Width
+        _downHeight = Me.Height
         _sizingLeft = False
         _sizingTop = False
         _sizingWidth = False
@@ -436,17 +431,17 @@ Public Class BigViewForm
                     ' Each axis has three cases: snap to the low bound, snap so the far edge meets
                     ' the high bound, or move freely.
                     If _formLeft + deltaX <= AppState.LoadingLeft Then
-                        _formLeft = 0 + AppState.LoadingLeft
+                        _formLeft = AppState.LoadingLeft
                     ElseIf _formLeft + deltaX + _formWidth >= AppState.LoadingLeft + AppState.LoadingWidth Then
-                        _formLeft = 0 - _formWidth + AppState.LoadingLeft + AppState.LoadingWidth
+                        _formLeft = AppState.LoadingLeft + AppState.LoadingWidth - _formWidth
                     ElseIf _formLeft + deltaX > AppState.LoadingLeft And _formLeft + deltaX + _formWidth < AppState.LoadingLeft + AppState.LoadingWidth Then
                         _formLeft = _formLeft + deltaX
                     End If
 
                     If _formTop + deltaY <= AppState.LoadingTop Then
-                        _formTop = 0 + AppState.LoadingTop
+                        _formTop = AppState.LoadingTop
                     ElseIf _formTop + deltaY + _formHeight >= AppState.LoadingTop + AppState.LoadingHeight Then
-                        _formTop = 0 - _formHeight + AppState.LoadingTop + AppState.LoadingHeight
+                        _formTop = AppState.LoadingTop + AppState.LoadingHeight - _formHeight
                     ElseIf _formTop + deltaY > AppState.LoadingTop And _formTop + deltaY + _formHeight < AppState.LoadingTop + AppState.LoadingHeight Then
                         _formTop = _formTop + deltaY
                     End If
@@ -844,10 +839,8 @@ Public Class BigViewForm
     ''' </summary>
     Private Sub DrawImageFitted(ByRef g As System.Drawing.Graphics)
         Dim imageWidth As Integer, imageHeight As Integer
-        Dim originX As Integer = 0
         Dim viewWidth As Integer = ImageView.Width
         Dim drawLeft As Integer, drawRight As Integer
-        Dim originY As Integer = 0
         Dim viewHeight As Integer = ImageView.Height
         imageWidth = AppState.CurrentFrame.Width
         imageHeight = AppState.CurrentFrame.Height
@@ -861,10 +854,8 @@ Public Class BigViewForm
 
     Private Sub DrawImageFrame(ByRef g As System.Drawing.Graphics)
         Dim imageWidth As Integer, imageHeight As Integer
-        Dim originX As Integer = 0
         Dim viewWidth As Integer = ImageView.Width
         Dim drawLeft As Integer, drawRight As Integer
-        Dim originY As Integer = 0
         Dim viewHeight As Integer = ImageView.Height
         imageWidth = AppState.CurrentFrame.Width
         imageHeight = AppState.CurrentFrame.Height
@@ -902,7 +893,7 @@ Public Class BigViewForm
         destY = Int(mappedY)
     End Sub
 
-    Public Sub HandleQualityNormalClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityNormalItem.Click
+    Private Sub QualityNormalItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles QualityNormalItem.Click
         AppState.QualityIndex = AppState.QualityLevel.Standard
         UpdateQualityChecks()
     End Sub
