@@ -11,8 +11,8 @@ Imports System.Media
 Public Class TrayForm
     Dim MouseDnX As Integer
     Dim MouseDnY As Integer
-    Dim Mx As Integer
-    Dim MyY As Integer
+    Dim DownWidth As Integer
+    Dim DownHeight As Integer
     Dim ClientW As Integer
     Dim ClientH As Integer
     Public _screenWidth As Integer
@@ -26,8 +26,6 @@ Public Class TrayForm
     Dim MouseLDn As Boolean = False
     Public _formLeft As Integer
     Public _formTop As Integer
-    Dim T80TH As Integer = 20
-    Dim T80TY As Integer = 0
     Dim IsReady As Boolean = True
     Dim OldFont As Font = DefaultFont
     Public _placeholderText As String = ""
@@ -38,7 +36,7 @@ Public Class TrayForm
         ImageBox.AllowDrop = True
         OldFont = My.Forms.MainForm.UiFont
         ClientW = Me.Width '128
-        ClientH = Me.Height + (T80TH * 0) '128
+        ClientH = Me.Height '128
 
         Dim wa As Rectangle = My.Computer.Screen.WorkingArea '作業領域の大きさ
 
@@ -52,7 +50,6 @@ Public Class TrayForm
         Dim g As Graphics = Graphics.FromImage(bm)
         Dim size As SizeF
         Dim tmpFont As Font
-        Dim Bw As Integer = 1
         ' Tries bold sizes from 50 down and keeps the first whose measured width fits the button;
         ' i = 0 ends the loop. The 30x30 bitmap only supplies a Graphics to measure with.
         For i As Integer = 50 To 1 Step -1
@@ -60,7 +57,6 @@ Public Class TrayForm
             size = g.MeasureString(CloseButton.Text, tmpFont)
             If size.Width < CloseButton.Width Then
                 CloseButton.Font = tmpFont
-                Bw = i
                 i = 0
             Else
                 tmpFont.Dispose()
@@ -89,8 +85,8 @@ Public Class TrayForm
 
         MouseDnX = e.X
         MouseDnY = e.Y
-        Mx = Me.Left * 0 + Me.Width
-        MyY = Me.Top * 0 + Me.Height
+        DownWidth = Me.Width
+        DownHeight = Me.Height
         TimeCntD = False
         TimeCntM = False
         TimeCntU = False
@@ -148,8 +144,6 @@ Public Class TrayForm
     End Sub
 
     Private Sub ImageBox_MouseUp(sender As System.Object, e As System.Windows.Forms.MouseEventArgs) Handles ImageBox.MouseUp
-        Dim MouseX As Integer = e.X
-        Dim MouseY As Integer = e.Y
 
     End Sub
 
@@ -202,20 +196,16 @@ Public Class TrayForm
         Dim DropFPs() As String
         DropFPs = e.Data.GetData(DataFormats.FileDrop)
         If DropFPs Is Nothing OrElse DropFPs.Length = 0 Then Exit Sub
-        Dim tmp01 As String = DropFPs(0) & vbNewLine
         Dim tmpExt As String
-        ' vbNewLine is two characters, so cutting the last two gives back DropFPs(0) unchanged;
-        ' only the first dropped item is used.
-        CurrentPath = Mid(tmp01, 1, Len(tmp01) - 2)
-        Dim shortcutIconpath As String
-        Dim shortcutfullpath As String
+        ' Only the first dropped item is used.
+        CurrentPath = DropFPs(0)
+        Dim shortcutTarget As String
+        Dim shortcutIcon As String
         Dim shortcutFileExist As Boolean
         tmpExt = Path.GetExtension(CurrentPath).ToLower
         If tmpExt = ".lnk" Then
-            ' Arguments go by position: the second receives the shortcut's target path and the
-            ' third its icon file, so CurrentPath becomes the target below.
-            ResolveShortcut(CurrentPath, shortcutIconpath, shortcutfullpath, shortcutFileExist)
-            CurrentPath = shortcutIconpath
+            ResolveShortcut(CurrentPath, shortcutTarget, shortcutIcon, shortcutFileExist)
+            CurrentPath = shortcutTarget
         End If
         If System.IO.Directory.Exists(CurrentPath) = True Then
             IsFolder = True
