@@ -29,7 +29,7 @@ Public Class ImageListForm
     Private bFirstAction As Boolean = False
 
     Private Sub ImageListForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        FormDiagMove()
+        ScaleLayout()
 
         ' Show and DoEvents let the window paint now. During the loops the form repaints only
         ' through their Refresh and DoEvents calls.
@@ -43,7 +43,6 @@ Public Class ImageListForm
 
     End Sub
     Public Sub LoadList()
-        Dim iDayseconds As Integer
         Dim iDaysecondBufor As Integer
         Dim bHeaderRead As Boolean = False
         StatusLabel.Text = "一覧読み込み"  '表示
@@ -77,7 +76,6 @@ Public Class ImageListForm
                     ' Spins until the millisecond reading changes, so each listed entry waits at
                     ' least one clock step before it is read; AppendList has no such wait.
                     Do While iDaysecondBufor = Now.Millisecond
-                        iDayseconds = 0
                     Loop
                     ' _cancelRequested is set by ForceQuitButton only while DoEvents runs below.
                     ' Nothing here clears it, so later loads stop at their first line until it is
@@ -99,15 +97,15 @@ Public Class ImageListForm
                                 sReadDelimitation = sDriveString & Mid(sReadDelimitation, 4, Len(sReadDelimitation) - 3)
                                 If System.IO.File.Exists(sReadDelimitation) = False Then
                                     '該当ファイルがない場合は、取得したパスで置換
-                                    Static s4 As String = ""
-                                    ' s4 is Static, so it keeps its value across calls on this
-                                    ' form. ImageStore.AskDrive is asked only while s4 is empty,
-                                    ' and the prefix is then replaced by s4 instead of the drive
-                                    ' letter.
-                                    If s4 = "" Then
-                                        ImageStore.AskDrive(s4)
+                                    Static chosenDrive As String = ""
+                                    ' chosenDrive is Static, so it keeps its value across calls on
+                                    ' this form. ImageStore.AskDrive is asked only while it is
+                                    ' empty, and the prefix is then replaced by chosenDrive instead
+                                    ' of the drive letter.
+                                    If chosenDrive = "" Then
+                                        ImageStore.AskDrive(chosenDrive)
                                     End If
-                                    sReadDelimitation = s4 & Mid(sReadDelimitationBase, 4, Len(sReadDelimitationBase) - 3)
+                                    sReadDelimitation = chosenDrive & Mid(sReadDelimitationBase, 4, Len(sReadDelimitationBase) - 3)
                                 End If
                             End If
                         End If
@@ -133,13 +131,12 @@ Public Class ImageListForm
                                         Dim wT As DateTime = Now
                                         Dim iDayseconds2 As Int64
                                         iDayseconds2 = DateDiff(DateInterval.Second, wToday, wT)
-                                        ' hh is whole minutes and mm the remaining seconds, so 125
-                                        ' s shows 02：05. Right keeps two digits, so 100 minutes
+                                        ' 125 s shows 02：05. Right keeps two digits, so 100 minutes
                                         ' shows as 00.
-                                        Dim hh As Integer = Int(iDayseconds2 / 60)
-                                        Dim mm As Integer = iDayseconds2 - (hh * 60)
+                                        Dim minutes As Integer = Int(iDayseconds2 / 60)
+                                        Dim seconds As Integer = iDayseconds2 - (minutes * 60)
                                         Dim sTimeNow As String
-                                        sTimeNow = Microsoft.VisualBasic.Right("00" & hh, 2) & "：" & Microsoft.VisualBasic.Right("00" & mm, 2)
+                                        sTimeNow = Microsoft.VisualBasic.Right("00" & minutes, 2) & "：" & Microsoft.VisualBasic.Right("00" & seconds, 2)
                                         ' OldAccess2 starts at -1 so the first accepted entry
                                         ' always sets the label; after that the label changes at
                                         ' most once a second.
@@ -201,9 +198,9 @@ Public Class ImageListForm
     Public Sub AppendList()
         Dim iwork As Integer = ImageStore.iListFilesVolume
         Dim bHeaderRead As Boolean = False
-        ' FDCLEAR fills sDriveStringDESKTOP and SearchFolders for OnedriveSwap2. LoadList does not
-        ' call it, so a direct LoadList uses whatever an earlier AppendList left.
-        Call FDCLEAR()
+        ' FindProfileFolders fills sDriveStringDESKTOP and SearchFolders for OnedriveSwap2.
+        ' LoadList does not call it, so a direct LoadList uses whatever an earlier AppendList left.
+        Call FindProfileFolders()
         ' An empty list falls back to LoadList, which stores with ソートなし instead of ソート.
         If ImageStore.iListFilesVolume = 0 Then
             LoadList()
@@ -249,11 +246,11 @@ Public Class ImageListForm
                                 sReadDelimitation = sDriveString & Mid(sReadDelimitation, 4, Len(sReadDelimitation) - 3)
                                 If System.IO.File.Exists(sReadDelimitation) = False Then
                                     '該当ファイルがない場合は、取得したパスで置換
-                                    Static sr2 As String = ""
-                                    If sr2 = "" Then
-                                        ImageStore.AskDrive(sr2)
+                                    Static chosenDrive As String = ""
+                                    If chosenDrive = "" Then
+                                        ImageStore.AskDrive(chosenDrive)
                                     End If
-                                    sReadDelimitation = sr2 & Mid(sReadDelimitationBase, 4, Len(sReadDelimitationBase) - 3)
+                                    sReadDelimitation = chosenDrive & Mid(sReadDelimitationBase, 4, Len(sReadDelimitationBase) - 3)
                                 End If
                             End If
                         End If
@@ -275,10 +272,10 @@ Public Class ImageListForm
                                         Dim wT As DateTime = Now
                                         Dim iDayseconds2 As Int64
                                         iDayseconds2 = DateDiff(DateInterval.Second, wToday, wT)
-                                        Dim hh As Integer = Int(iDayseconds2 / 60)
-                                        Dim mm As Integer = iDayseconds2 - (hh * 60)
+                                        Dim minutes As Integer = Int(iDayseconds2 / 60)
+                                        Dim seconds As Integer = iDayseconds2 - (minutes * 60)
                                         Dim sTimeNow As String
-                                        sTimeNow = Microsoft.VisualBasic.Right("00" & hh, 2) & "：" & Microsoft.VisualBasic.Right("00" & mm, 2)
+                                        sTimeNow = Microsoft.VisualBasic.Right("00" & minutes, 2) & "：" & Microsoft.VisualBasic.Right("00" & seconds, 2)
                                         If OldAccess3 <> iDayseconds2 Then
                                             OldAccess3 = iDayseconds2
                                             Me.TimeLabel.Text = sTimeNow
@@ -360,11 +357,11 @@ Public Class ImageListForm
         _listWriter.WriteLine(iVolume)
 
         _listWriter.WriteLine(count)  '書き込み個数
-        Dim wij As Int32 = 0
+        Dim written As Int32 = 0
         For i1 = 1 To iVolume    'ファイル数
             Dim sReadDelimitation As String = ImageStore.rListFiles(i1).sAddress   '一覧から一個
             ' Existence is checked on the real path before the prefix swap. A marked entry whose
-            ' file is gone is skipped and makes wij fall short of count.
+            ' file is gone is skipped and makes written fall short of count.
             If System.IO.File.Exists(sReadDelimitation) = True Then
                 'ファイル名置き換え判断
                 If Me.ReplacePathPrefix = True Then
@@ -376,22 +373,22 @@ Public Class ImageListForm
                     'ファイル書き込み
                     Try
                         _listWriter.WriteLine(sReadDelimitation)
-                        wij += 1  '書き込み個数
+                        written += 1  '書き込み個数
                     Catch ex As System.Exception
                         Exit For
                     End Try
                 End If
-                ProgressLabel.Text = "+" & wij & "/" & iVolume & vbNewLine & sReadDelimitation
+                ProgressLabel.Text = "+" & written & "/" & iVolume & vbNewLine & sReadDelimitation
                 ProgressLabel.Refresh()
                 '経過時間を加算
                 Static OldAccess4 As Int64 = -1
                 Dim wT As DateTime = Now
                 Dim iDayseconds2 As Int64
                 iDayseconds2 = DateDiff(DateInterval.Second, wToday, wT)
-                Dim hh As Integer = Int(iDayseconds2 / 60)
-                Dim mm As Integer = iDayseconds2 - (hh * 60)
+                Dim minutes As Integer = Int(iDayseconds2 / 60)
+                Dim seconds As Integer = iDayseconds2 - (minutes * 60)
                 Dim sTimeNow As String
-                sTimeNow = Microsoft.VisualBasic.Right("00" & hh, 2) & "：" & Microsoft.VisualBasic.Right("00" & mm, 2)
+                sTimeNow = Microsoft.VisualBasic.Right("00" & minutes, 2) & "：" & Microsoft.VisualBasic.Right("00" & seconds, 2)
                 If OldAccess4 <> iDayseconds2 Then
                     OldAccess4 = iDayseconds2
                     Me.TimeLabel.Text = sTimeNow
@@ -406,7 +403,7 @@ Public Class ImageListForm
 
         _listWriter.WriteLine("END")
         _listWriter.Close()
-        If count <> wij Then
+        If count <> written Then
             MsgBox("保存が正常にできませんでした")
         End If
     End Sub
@@ -453,7 +450,8 @@ Public Class ImageListForm
         End If
     End Sub
     Private Sub OnedriveSwap2(ByRef path As String)
-        ' Only paths on drive C under the profile folder recorded by FDCLEAR are rerouted.
+        ' Only paths on drive C under the profile folder recorded by FindProfileFolders
+        ' are rerouted.
         If Mid(path, 1, 1) = "C" Then
         Else
             Exit Sub
@@ -497,9 +495,8 @@ Public Class ImageListForm
                 End If
             End If
         Next k
-        Dim k1 As Integer = 0
     End Sub
-    Private Sub FDCLEAR()
+    Private Sub FindProfileFolders()
         Dim n As Int32
         Dim strFiles() As String
         'デスクトップ上にあるすべてのディレクトリを取得する
@@ -568,7 +565,7 @@ Public Class ImageListForm
         End
     End Sub
 
-    Private Sub FormDiagMove()
+    Private Sub ScaleLayout()
         ' bFirstAction blocks re-entry while the layout changes. It is cleared at the end, so
         ' every later call scales again from the fixed designer values.
         If bFirstAction = True Then
