@@ -1,6 +1,6 @@
 Public Class DriveSelectionForm
 
-    Private Sub FormDrive_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub DriveSelectionForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
     End Sub
 
     ''' <summary>
@@ -16,7 +16,7 @@ Public Class DriveSelectionForm
 
     Public BaseWidth As Integer
     Public BaseHeight As Integer
-    Private Sub FormDrive_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub DriveSelectionForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         ' Must be read before フォント関連, which sizes the list from it.
         BaseListHeight = DriveList.Height
@@ -30,13 +30,13 @@ Public Class DriveSelectionForm
         DriveList.SetItemChecked(idx, True)
 
         SelectedDrive = DriveList.Items(0)
-        Dim mmm As Integer = DriveList.Items.Count
+        Dim itemCount As Integer = DriveList.Items.Count
         ' Grows by one list height per extra item; 38 high with 6 items adds 38*5+2 = 192.
-        Dim plusing As Integer = DriveList.Height * (mmm - 1) + 2
-        DriveList.Height += plusing
-        DecideButton.Top += plusing
-        CancelButton.Top += plusing
-        Me.Height += plusing
+        Dim growth As Integer = DriveList.Height * (itemCount - 1) + 2
+        DriveList.Height += growth
+        DecideButton.Top += growth
+        CancelButton.Top += growth
+        Me.Height += growth
 
         Dim rect As Rectangle
         rect = My.Computer.Screen.WorkingArea
@@ -71,7 +71,6 @@ Public Class DriveSelectionForm
 
 
             SelectedDrive = DriveList.SelectedItem
-            Dim f As Boolean = DriveList.GetItemChecked(se)
             idx = se
 
             ' Clear all, then tick one, so only the chosen entry stays ticked.
@@ -117,8 +116,6 @@ Public Class DriveSelectionForm
 
         ' Sizes come from the 793x172 design layout; ZoomY 2 gives 1586x344.
         Me.ClientSize = New Size(793 * AppState.ZoomY, 172 * AppState.ZoomY)
-
-        Dim ff As New Font(DefaultFont.Name, 9 * AppState.ZoomX * AppState.ZoomY)
 
         ' Font sizes scale by ZoomX times ZoomY.
         DriveList.Font = New Font("MS UI Gothic", 24 * AppState.ZoomX * AppState.ZoomY, _
