@@ -163,6 +163,7 @@ Public Class MainForm
             _delays(i) = Math.Max(delay, 10)
         Next
         If hasDelays Then img.SelectActiveFrame(_frameDimension, 0)
+        If _image IsNot Nothing Then _image.Dispose()
         _image = img
         _frame = 0
         _frameTime = 0
@@ -192,8 +193,10 @@ Public Class MainForm
     End Function
 
     Private Sub ShowFrame()
+        Dim oldFrame As Image = AppState.CurrentFrame
         AppState.CurrentFrame = New Bitmap(_image)
         PictureBox1.Image = AppState.CurrentFrame
+        oldFrame.Dispose()
         ImageChanged = True
     End Sub
 

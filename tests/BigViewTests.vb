@@ -39,9 +39,11 @@ Public Class BigViewTests
                    OpenGif()
                    Assert.Equal(Color.Red.ToArgb(), TickAfter(150).ToArgb())
                    Dim shown As Image = View.ImageView.Image
+                   Dim current As Image = AppState.CurrentFrame
                    Assert.Equal(Color.Lime.ToArgb(), TickAfter(200).ToArgb())
-                   ' The frame replaced is released.
+                   ' The frames replaced are released.
                    Assert.Throws(Of ArgumentException)(Function() shown.Width)
+                   Assert.Throws(Of ArgumentException)(Function() current.Width)
                    Assert.Equal(Color.Blue.ToArgb(), TickAfter(500).ToArgb())
                    Assert.Equal(Color.Red.ToArgb(), TickAfter(700).ToArgb())
                End Sub)
